@@ -154,6 +154,66 @@ Public Class Form_Launcher
         End If
     End Sub
 
+    Private Sub Form_Launcher_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        'マウス押下時
+        Dim i As Integer
+        Dim wkFileName As String = Nothing
+        Dim wkArguments() As String = Nothing
+
+        For i = (0) To Yukou_TagSu - 1                                              'タグ上の押下
+            If Tags(i).X <= e.X And e.X < Tags(i).X + Tags(i).Width And Tags(i).Y <= e.Y And e.Y < Tags(i).Y + Tags(i).Height Then
+                If e.Button = MouseButtons.Left Or (e.Button = MouseButtons.Right And kousei_kidou_mode = "setting") Then
+                    If TagsIndex <> i Then
+                        TagsIndex = i                                               '選択タグの切替
+                        IconKakudaiSW = (False)
+                        savIconindex = (99)
+                        GamenHyoji(TagsIndex)
+                    End If
+                    If kousei_kidou_mode = "setting" Then
+                        If e.Button = MouseButtons.Left Then                        'タグ移動開始
+                            TagMoveSw = (True)
+                            TagMousePoint = New Point(e.X, e.Y)
+                            TagSyokiPoint = New Point(Tags(i).X, Tags(i).Y)
+                        Else
+                            ContextMenu2.Show(Me, New Point(e.X, e.Y))              'タグメニュー
+                        End If
+                    End If
+                End If
+                Exit Sub
+            End If
+        Next
+
+        If Not (IconHyojiRyouikiSW Or kousei_kidou_mode = "setting") Then Exit Sub
+        For i = (0) To Yukou_IconSu - 1                                             'アイコン上の押下
+            If Icons(i).X <= e.X And e.X < Icons(i).X + Icons(i).Width And Icons(i).Y <= e.Y And e.Y < Icons(i).Y + Icons(i).Height Then
+                If kousei_kidou_mode = "normal" Then
+                    If e.Button = MouseButtons.Left Then                            'プログラム起動
+                        Call GetArguments(kousei_tag_programid(TagsIndex, i), wkFileName, wkArguments)
+                        Try
+                            If wkArguments Is Nothing Then
+                                Process.Start(wkFileName)
+                            Else
+                                Process.Start(wkFileName, String.Join(" ", wkArguments))
+                            End If
+                        Catch ex As Exception
+                            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+                        End Try
+                    End If
+                Else
+                    IconsIndex = i                                                  '選択アイコン
+                    If e.Button = MouseButtons.Left Then                            'アイコン移動開始
+                        IconMoveSw = (True)
+                        IconMousePoint = New Point(e.X, e.Y)
+                        IconSyokiPoint = New Point(Icons(i).X, Icons(i).Y)
+                    ElseIf e.Button = MouseButtons.Right Then
+                        ContextMenu3.Show(Me, New Point(e.X, e.Y))                  'アイコンメニュー
+                    End If
+                End If
+                Exit Sub
+            End If
+        Next
+    End Sub
+
     Private Sub Form_Launcher_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
         'マウス押下上げ時
         If TagMoveSw = True Then                                                    'タグ移動判定
@@ -588,9 +648,9 @@ SYORI:
             If ix1 = TagsIndex Then                                                 '選択されているタグ
                 ' Tag_01 is the selected look and Tag_02 the others. The path is relative, so it
                 ' resolves against the process's current directory.
-                imgPath = "Image\" & ImageFolderKensaku(kousei_tag_image(ix1)) & "\Tag_01.png"
+                imgPath = ("Image\" & ImageFolderKensaku(kousei_tag_image(ix1)) & "\Tag_01.png").Replace("\"c, IO.Path.DirectorySeparatorChar)
             Else
-                imgPath = "Image\" & ImageFolderKensaku(kousei_tag_image(ix1)) & "\Tag_02.png"
+                imgPath = ("Image\" & ImageFolderKensaku(kousei_tag_image(ix1)) & "\Tag_02.png").Replace("\"c, IO.Path.DirectorySeparatorChar)
             End If
             bmp = New Bitmap(imgPath)
             ' The images are drawn for a bottom strip; "B" needs no rotation and the other edges
@@ -858,7 +918,7 @@ SYORI:
             Dim i As Integer
             Dim grp As Graphics = Me.CreateGraphics()
 
-            imgPath = "Image\" & ImageFolderKensaku(kousei_tag_image(TagsIndex)) & "\Icon_03.png"
+            imgPath = ("Image\" & ImageFolderKensaku(kousei_tag_image(TagsIndex)) & "\Icon_03.png").Replace("\"c, IO.Path.DirectorySeparatorChar)
             Try
                 bmp = New Bitmap(imgPath)
             Catch ex As Exception
@@ -906,7 +966,7 @@ SYORI:
             IconBasyoSet(hix1)
         End If
         ' Icon_04 is the frame drawn under every icon, from the current tag's image folder.
-        Dim imgPath As String = "Image\" & ImageFolderKensaku(kousei_tag_image(TagsIndex)) & "\Icon_04.png"
+        Dim imgPath As String = ("Image\" & ImageFolderKensaku(kousei_tag_image(TagsIndex)) & "\Icon_04.png").Replace("\"c, IO.Path.DirectorySeparatorChar)
         Dim bmp As New Bitmap(imgPath)
         grp.DrawImage(bmp, Icons(hix1).X, Icons(hix1).Y, _
                       CSng(Icons(hix1).Width / bmp.Width) * bmp.Width, _

@@ -146,7 +146,7 @@ Public Class Form_Tag_Settings
         ' Any failure, such as a missing image file, is swallowed and leaves the preview blank or
         ' half drawn.
         Try
-            Dim strFilepath As String = "Image\" & ImageFolderKensaku(ImageFileNo) & "\Tag_01.png" 'ワークディレクトリ相対パス
+            Dim strFilepath As String = ("Image\" & ImageFolderKensaku(ImageFileNo) & "\Tag_01.png").Replace("\"c, IO.Path.DirectorySeparatorChar) 'ワークディレクトリ相対パス
             Dim MyBitmap As New Bitmap(strFilepath) 'イメージファイルのインスタンスを生成
             ' "B" keeps the image as stored; the other edges rotate it to face their side.
             Select Case kousei_hyouji_ichi

@@ -239,11 +239,11 @@ Module Launcher
                     wkIniFile = ""
                 Case Else
                     '   ディレクトリの指定があった場合は’\’を追加する
-                    If wkIniFile.Substring(wkIniFile.Length - 1) <> "\" Then
-                        wkIniFile = wkIniFile & "\"
+                    If wkIniFile.Substring(wkIniFile.Length - 1) <> IO.Path.DirectorySeparatorChar Then
+                        wkIniFile = wkIniFile & IO.Path.DirectorySeparatorChar
                     End If
                     '   Launcher.ini を含めたフルパスにする
-                    wkIniFile = wkIniFile & "Launcher\Launcher.ini"
+                    wkIniFile = wkIniFile & IO.Path.Combine("Launcher", "Launcher.ini")
             End Select
 
             If System.IO.File.Exists(wkIniFile) Then
@@ -257,7 +257,7 @@ Module Launcher
                 ' 構成ファイルに内容を書き込む
                 System.IO.Directory.CreateDirectory(System.Environment.GetFolderPath( _
                                                     System.Environment.SpecialFolder.ApplicationData) & _
-                                                    "\sharp\nextone")
+                                                    "\sharp\nextone".Replace("\"c, IO.Path.DirectorySeparatorChar))
                 StOiHairu = New System.IO.StreamWriter(appConfigPath, False, System.Text.Encoding.GetEncoding("utf-8"))
                 StOiHairu.Write(wkHairu)
                 StOiHairu.Close()
@@ -265,7 +265,7 @@ Module Launcher
 
                 System.IO.Directory.CreateDirectory(System.Environment.GetFolderPath( _
                                                     System.Environment.SpecialFolder.ApplicationData) & _
-                                                    "\sharp\nextone")
+                                                    "\sharp\nextone".Replace("\"c, IO.Path.DirectorySeparatorChar))
                 StOiHairu = New System.IO.StreamWriter(appConfigPath, False, System.Text.Encoding.GetEncoding("utf-8"))
 
                 ' 空の内容を書き込む
@@ -345,8 +345,8 @@ Module Launcher
                     End If
                     Dim wkAISPass As String
                     wkAISPass = RegRead("Software\SHARP\ais1", "ais1Dir")
-                    If wkAISPass.Substring(wkAISPass.Length - 1) <> "\" Then
-                        wkAISPass = wkAISPass & "\"
+                    If wkAISPass.Substring(wkAISPass.Length - 1) <> IO.Path.DirectorySeparatorChar Then
+                        wkAISPass = wkAISPass & IO.Path.DirectorySeparatorChar
                     End If
 
                     LastTagIx += 1                                    ' タグの追加
@@ -354,8 +354,8 @@ Module Launcher
                     ' "01" is the colour code that ImageFolderKensaku maps to the "black" folder.
                     kousei_tag_image(LastTagIx) = "01"                ' 命名辞典の符号から取得する
                     kousei_tag_programname(LastTagIx, 0) = "アイスワン"
-                    kousei_tag_programid(LastTagIx, 0) = wkAISPass & "sys\ais1.exe"
-                    kousei_tag_programicon(LastTagIx, 0) = wkAISPass & "Launcher\Icon\aisone_icon.png"
+                    kousei_tag_programid(LastTagIx, 0) = wkAISPass & IO.Path.Combine("sys", "ais1.exe")
+                    kousei_tag_programicon(LastTagIx, 0) = wkAISPass & IO.Path.Combine("Launcher", "Icon", "aisone_icon.png")
 
 
                     ' 名称への反映チェック
@@ -401,7 +401,7 @@ Module Launcher
         Dim wkBackupFile As String
         '起動タグ保持構成ファイルのバックアップパスを生成
         wkBackupFile = System.Environment.GetFolderPath( _
-                                  System.Environment.SpecialFolder.ApplicationData) & "\sharp\nextone\Launcher.ini_"
+                                  System.Environment.SpecialFolder.ApplicationData) & "\sharp\nextone\Launcher.ini_".Replace("\"c, IO.Path.DirectorySeparatorChar)
         ' Gives a name such as Launcher.ini_yyyyMMdd_HHmmss. A second backup in the same second
         ' overwrites the first.
         wkBackupFile = wkBackupFile & Format(Now(), "yyyyMMdd") & "_" & Format(Now(), "HHmmss")

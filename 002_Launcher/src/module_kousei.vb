@@ -8,7 +8,7 @@ Module module_kousei
     ''' Built under the per-user roaming application data folder, so each Windows user has a
     ''' separate file.
     ''' </summary>
-    Public appConfigPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\sharp\nextone\Launcher.ini"
+    Public appConfigPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\sharp\nextone\Launcher.ini".Replace("\"c, IO.Path.DirectorySeparatorChar)
     ''' <summary>
     ''' Persisted as the last_used_tag key.
     ''' </summary>
