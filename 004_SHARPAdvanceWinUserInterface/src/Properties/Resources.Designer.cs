@@ -54,5 +54,59 @@ namespace SHARP.Advance.Win.UserInterface.Properties {
                 return ResourceManager.GetString("DELETE_TABLE_NAME", resourceCulture);
             }
         }
+        
+        /// <summary>
+        ///   Directory permissions for upload: permission, a tab, and a server path regex per line.
+        /// </summary>
+        internal static string dir_permission {
+            get {
+                return ResourceManager.GetString("dir_permission", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   File permissions for upload: permission, a tab, and a server path regex per line.
+        /// </summary>
+        internal static string file_permission {
+            get {
+                return ResourceManager.GetString("file_permission", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Directory permissions for blog upload, in the same form.
+        /// </summary>
+        internal static string blog_dir_permission {
+            get {
+                return ResourceManager.GetString("blog_dir_permission", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   File permissions for blog upload, in the same form.
+        /// </summary>
+        internal static string blog_file_permission {
+            get {
+                return ResourceManager.GetString("blog_file_permission", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Regexes of the server folders that download takes, one per line.
+        /// </summary>
+        internal static string allow_dir_list {
+            get {
+                return ResourceManager.GetString("allow_dir_list", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Regexes of the server files that download takes, one per line.
+        /// </summary>
+        internal static string allow_file_list {
+            get {
+                return ResourceManager.GetString("allow_file_list", resourceCulture);
+            }
+        }
     }
 }

@@ -1,0 +1,67 @@
+using System;
+using System.Collections;
+using SHARP.Advance.Win.Common;
+using SHARP.Advance.Win.UserInterface;
+using Xunit;
+
+namespace CsTests
+{
+	public class DataAccessTests
+	{
+		public DataAccessTests()
+		{
+			TestDatabase.Create();
+			AdvanceProperties.SiteId = "7";
+			TestDatabase.Execute("INSERT INTO DT_SERVER (SITE_ID, SITE_NAME, FOLDER_NAME) VALUES (7, 'Shop', 'shop')");
+			TestDatabase.Execute("INSERT INTO DT_PASSWORD VALUES (?, ?, ?, ?)", 7, "secret", "S", true);
+			TestDatabase.Execute("INSERT INTO DT_MODE_SELECT VALUES (?, ?, ?)", 7, "N", false);
+		}
+
+		[Fact]
+		public void RowsReadBackWithEachColumnType()
+		{
+			ArrayList sites = new DtSiteSaveDataAccess().GetSiteList();
+			SelectedSiteData site = Assert.IsType<SelectedSiteData>(Assert.Single(sites));
+			Assert.Equal(7, site.SiteId);
+			Assert.Equal("Shop", site.SiteSaveName);
+			Assert.Equal("shop", new DtSiteSaveDataAccess().GetSiteFolderName(7));
+
+			DtPasswordData password = new DtPasswordDataAccess().GetPasswordInfo(7);
+			Assert.Equal("secret", password.Password);
+			Assert.Equal("S", password.LimitingOperation);
+			Assert.True(password.CookieProcess);
+
+			ModeSelectInfoData mode = new DtModeSelectDataAccess().GetModeSelectInfo(7);
+			Assert.Equal(7, mode.SiteId);
+			Assert.Equal("N", mode.StartMode);
+			Assert.False(mode.NextDispFlg);
+		}
+
+		[Fact]
+		public void AMissingRowIsAnAdvanceException()
+		{
+			Assert.Throws<AdvanceException>(() => new DtModeSelectDataAccess().GetModeSelectInfo(8));
+		}
+
+		[Fact]
+		public void RolledBackWritesLeaveNothingAndScheduleCommits()
+		{
+			string[] tables = { "DT_PASSWORD", "DT_MODE_SELECT" };
+			AdvanceDataAcccessUtil dac = new AdvanceDataAcccessUtil();
+			dac.BeginTrans();
+			new SiteDeleteDataAccess().DeleteSiteData(tables, 7, dac);
+			Assert.True(dac.IsTransaction());
+			dac.Rollback();
+			Assert.False(dac.IsTransaction());
+			dac.Rollback();
+			Assert.Equal(1L, TestDatabase.Scalar("SELECT COUNT(*) FROM DT_PASSWORD"));
+
+			dac.BeginTrans();
+			new SiteDeleteDataAccess().DeleteSiteData(tables, 7, dac);
+			new JobSchedule().Schedule("P0001", dac);
+			Assert.False(dac.IsTransaction());
+			Assert.Equal(0L, TestDatabase.Scalar("SELECT COUNT(*) FROM DT_PASSWORD"));
+			Assert.Equal(0L, TestDatabase.Scalar("SELECT COUNT(*) FROM DT_MODE_SELECT"));
+		}
+	}
+}
