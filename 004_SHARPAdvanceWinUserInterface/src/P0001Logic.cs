@@ -23,9 +23,9 @@ namespace SHARP.Advance.Win.UserInterface
 		char[] lineSeparators = new char[] { '\n' };
 
 		///<summary>Site folder name</summary>
-		const string siteFolder = "site\\";
+		static readonly string siteFolder = "site" + System.IO.Path.DirectorySeparatorChar;
 
-		private const string backupFolder = "backup\\";
+		private static readonly string backupFolder = "backup" + System.IO.Path.DirectorySeparatorChar;
 
 		/// <summary>Constructor</summary>
 		public P0001Logic()

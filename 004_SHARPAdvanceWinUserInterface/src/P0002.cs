@@ -1,0 +1,46 @@
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+
+using SHARP.Advance.Win.Common;
+
+namespace SHARP.Advance.Win.UserInterface
+{
+	/// <summary>
+	/// Mode selection: shows the edit modes "N" and "A", preselected from EditMode. OK stores the
+	/// choice in EditMode and sets ModeSelectMode "0"; Cancel changes nothing.
+	/// </summary>
+	public class P0002 : BasePopUpForm
+	{
+		private RadioButton rdoNormal;
+		private RadioButton rdoAdvance;
+
+		public P0002()
+		{
+			rdoNormal = new RadioButton { Name = "rdoNormal", Text = "ノーマルモード", Location = new Point(24, 16), AutoSize = true };
+			rdoAdvance = new RadioButton { Name = "rdoAdvance", Text = "アドバンスモード", Location = new Point(24, 44), AutoSize = true };
+			Button btnOk = new Button { Name = "btnOk", Text = "OK", Location = new Point(72, 84), Size = new Size(80, 27) };
+			Button btnCancel = new Button { Name = "btnCancel", Text = "キャンセル", Location = new Point(160, 84), Size = new Size(80, 27), DialogResult = DialogResult.Cancel };
+			btnOk.Click += new EventHandler(btnOk_Click);
+			Controls.AddRange(new Control[] { rdoNormal, rdoAdvance, btnOk, btnCancel });
+			AcceptButton = btnOk;
+			CancelButton = btnCancel;
+			ClientSize = new Size(256, 124);
+			FormBorderStyle = FormBorderStyle.FixedDialog;
+			MaximizeBox = false;
+			MinimizeBox = false;
+			StartPosition = FormStartPosition.CenterParent;
+			Text = "モードの選択";
+			rdoNormal.Checked = AdvanceProperties.EditMode == "N";
+			rdoAdvance.Checked = !rdoNormal.Checked;
+		}
+
+		private void btnOk_Click(object sender, EventArgs e)
+		{
+			AdvanceProperties.EditMode = rdoNormal.Checked ? "N" : "A";
+			AdvanceProperties.ModeSelectMode = "0";
+			DialogResult = DialogResult.OK;
+			Close();
+		}
+	}
+}
