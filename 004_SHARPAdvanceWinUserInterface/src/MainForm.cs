@@ -18,6 +18,7 @@ namespace SHARP.Advance.Win.UserInterface
 			MenuStrip menu = new MenuStrip();
 			ToolStripMenuItem site = new ToolStripMenuItem("サイト");
 			site.DropDownItems.Add("サイトの選択", null, delegate { OpenSiteSelection(); });
+			site.DropDownItems.Add("サイトのサーバ設定", null, delegate { OpenSiteSettings(); });
 			menu.Items.Add(site);
 			Controls.Add(menu);
 			MainMenuStrip = menu;
@@ -41,9 +42,15 @@ namespace SHARP.Advance.Win.UserInterface
 			}
 		}
 
-		/// <summary>Opens the site server settings of the current site.</summary>
-		public void OpenSiteSettings()
+		/// <summary>Opens the site server settings of the current site inside the main window.</summary>
+		public S0603 OpenSiteSettings()
 		{
+			if (AdvanceProperties.SiteId == string.Empty)
+				return null;
+			S0603 settings = new S0603();
+			settings.MdiParent = this;
+			settings.Show();
+			return settings;
 		}
 
 		public void SetSiteName(string siteName)

@@ -1,6 +1,7 @@
 using System.Data;
 using System.Data.OleDb;
 using SHARP.Advance.Win.Common;
+using SHARP.Advance.Win.DataMapping.System;
 
 namespace SHARP.Advance.Win.UserInterface
 {

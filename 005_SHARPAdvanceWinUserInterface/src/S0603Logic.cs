@@ -3,6 +3,7 @@ using System.IO;
 using System.Data;
 using System.Data.OleDb;
 using SHARP.Advance.Win.Common;
+using SHARP.Advance.Win.DataMapping.System;
 
 namespace SHARP.Advance.Win.UserInterface
 {

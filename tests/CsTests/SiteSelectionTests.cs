@@ -145,6 +145,7 @@ namespace CsTests
 			foreach (string table in new[] { "DT_SERVER", "DT_MODE_SELECT", "DT_PASSWORD", "DT_LAYOUT" })
 				Assert.Equal(1L, TestDatabase.Scalar("SELECT COUNT(*) FROM " + table + " WHERE SITE_ID = 5"));
 			Assert.Equal(string.Empty, new DtSiteSaveDataAccess().GetSiteFolderName(5));
+			Assert.IsType<S0603>(Assert.Single(main.MdiChildren));
 		}
 
 		[Fact]
