@@ -432,12 +432,12 @@ namespace SHARP.Advance.Win.UserInterface
             get { return localSitePath; }
             set
             {
-                // Ensures one trailing backslash before GetFullPath, so "C:\work\site" and
-                // "C:\work\site\" both give "C:\work\site\". The "www\" and "ssl\" subfolders are
-                // then appended to that.
-                if (!string.IsNullOrEmpty(value) && !value.EndsWith("\\"))
+                // Ensures one trailing directory separator before GetFullPath, so "C:\work\site" and
+                // "C:\work\site\" both give "C:\work\site\". The "www" and "ssl" subfolders, each with
+                // a trailing separator, are then appended to that.
+                if (!string.IsNullOrEmpty(value) && !value.EndsWith(Path.DirectorySeparatorChar.ToString()))
                 {
-                    localSitePath = value + "\\";
+                    localSitePath = value + Path.DirectorySeparatorChar;
                 }
                 else
                 {
@@ -448,8 +448,8 @@ namespace SHARP.Advance.Win.UserInterface
                 localSitePath = Path.GetFullPath(localSitePath);
 
                 // ローカルパス取得
-                this.localHtmlPath = localSitePath + "www\\";
-                this.localSslPath = localSitePath + "ssl\\";
+                this.localHtmlPath = localSitePath + "www" + Path.DirectorySeparatorChar;
+                this.localSslPath = localSitePath + "ssl" + Path.DirectorySeparatorChar;
             }
         }
 
@@ -1030,7 +1030,7 @@ namespace SHARP.Advance.Win.UserInterface
                         break;
                     case PROCESS_MODE.UNUSED_FILE:
                         // 未使用ファイル調査
-                        isSuccess = UnusedFileResearch(this.fileList);
+                        isSuccess = UnusedFileResearch(this.fileList = new P0902List());
                         break;
                 }
 
@@ -1823,8 +1823,8 @@ namespace SHARP.Advance.Win.UserInterface
                 // Everything under local\img and local\doc is kept. The folder path is escaped
                 // first and the placeholder swapped afterwards, so the placeholder characters do
                 // not reach the regex unescaped.
-                excludePath.Add(("^(" + Regex.Escape(localLocalSitePath + @"\" + REPLACE_STRING_DIR) + ").*$").Replace(REPLACE_STRING_DIR, "img")); // img dirを除外パスに追加
-                excludePath.Add(("^(" + Regex.Escape(localLocalSitePath + @"\" + REPLACE_STRING_DIR) + ").*$").Replace(REPLACE_STRING_DIR, "doc")); // doc dirを除外パスに追加
+                excludePath.Add(("^(" + Regex.Escape(localLocalSitePath + Path.DirectorySeparatorChar + REPLACE_STRING_DIR) + ").*$").Replace(REPLACE_STRING_DIR, "img")); // img dirを除外パスに追加
+                excludePath.Add(("^(" + Regex.Escape(localLocalSitePath + Path.DirectorySeparatorChar + REPLACE_STRING_DIR) + ").*$").Replace(REPLACE_STRING_DIR, "doc")); // doc dirを除外パスに追加
                 // "Desc" listings are used for deletion so that each list comes back in the order
                 // the deletes need.
                 FTPProcess.GetLocalDirectoryFileDesc(localLocalSitePath, ref localSize, localDir, localFile, excludePath);
@@ -2079,6 +2079,9 @@ namespace SHARP.Advance.Win.UserInterface
         /// <returns></returns>
         private bool Site_LocalDataUpload(string localPath, string serverPath, P0902List local_dir, P0902List local_file)
         {
+            // The target root itself, such as a staging root removed by an earlier live upload,
+            // must exist before its subfolders can be made.
+            if (local_dir.Count + local_file.Count > 0 && !ftpProcess.DoMkdir(serverPath)) return false;
             // Directories are created before files, so every parent folder exists on the server
             // before STOR writes into it.
             foreach (P0902Data updir in local_dir)
@@ -2364,7 +2367,7 @@ namespace SHARP.Advance.Win.UserInterface
             }
 
             // ローカルパスをサーバ用パスに変更
-            return targetPath.Replace(localPath, work_serverPath).Replace("\\", "/");
+            return targetPath.Replace(localPath, work_serverPath).Replace(Path.DirectorySeparatorChar.ToString(), "/");
         }
 
         /// <summary>
@@ -2377,13 +2380,13 @@ namespace SHARP.Advance.Win.UserInterface
         private string CreateLocalPath(string serverPath, string localPath, string targetPath)
         {
             string work_localPath = localPath;
-            if (!work_localPath.EndsWith("\\"))
+            if (!work_localPath.EndsWith(Path.DirectorySeparatorChar.ToString()))
             {
-                work_localPath += "\\"; // 末尾に「\」がなければ追加
+                work_localPath += Path.DirectorySeparatorChar; // 末尾に区切り文字がなければ追加
             }
 
             // サーババスをローカルパスに変更
-            return targetPath.Replace(serverPath, work_localPath).Replace(FTP_DIR_SEPARATOR, "\\");
+            return targetPath.Replace(serverPath, work_localPath).Replace(FTP_DIR_SEPARATOR, Path.DirectorySeparatorChar.ToString());
         }
 
         /// <summary>
@@ -2553,7 +2556,7 @@ namespace SHARP.Advance.Win.UserInterface
             // 
             this.txbLog.BackColor = System.Drawing.SystemColors.Control;
             this.txbLog.Location = new System.Drawing.Point(19, 112);
-            this.txbLog.MaxLength = 2147483646;
+            this.txbLog.MaxLength = 2147483645;
             this.txbLog.Multiline = true;
             this.txbLog.Name = "txbLog";
             this.txbLog.ReadOnly = true;

@@ -1,8 +1,6 @@
 using System;
 using System.Data.OleDb;
 using System.Windows.Forms;
-using SHARP.Advance.Win.Process;
-using SHARP.Advance.Win.DataHandler;
 
 using Dart.PowerTCP.SecureFtp;
 

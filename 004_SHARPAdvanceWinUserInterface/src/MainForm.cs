@@ -1,7 +1,9 @@
 using System;
+using System.IO;
 using System.Windows.Forms;
 
 using SHARP.Advance.Win.Common;
+using SHARP.Advance.Win.DataMapping.System;
 
 namespace SHARP.Advance.Win.UserInterface
 {
@@ -20,6 +22,7 @@ namespace SHARP.Advance.Win.UserInterface
 			site.DropDownItems.Add("サイトの選択", null, delegate { OpenSiteSelection(); });
 			site.DropDownItems.Add("サイトのサーバ設定", null, delegate { OpenSiteSettings(); });
 			menu.Items.Add(site);
+			menu.Items.Add(TransferMenu());
 			Controls.Add(menu);
 			MainMenuStrip = menu;
 			IsMdiContainer = true;
@@ -51,6 +54,76 @@ namespace SHARP.Advance.Win.UserInterface
 			settings.MdiParent = this;
 			settings.Show();
 			return settings;
+		}
+
+		private ToolStripMenuItem TransferMenu()
+		{
+			ToolStripMenuItem ftp = new ToolStripMenuItem("FTP");
+			foreach (P0902.TARGET_SITE target in new[] { P0902.TARGET_SITE.TEST_SITE, P0902.TARGET_SITE.MAIN_SITE })
+			{
+				ToolStripMenuItem upload = new ToolStripMenuItem(target == P0902.TARGET_SITE.TEST_SITE ? "テストサイトへアップロード" : "本番サイトへアップロード");
+				AddTransfer(upload, "更新されたファイル", P0902.PROCESS_MODE.FTP_UPLOAD, target, P0902.UPLOAD_MODE.UPDATE_OVERWRITE);
+				AddTransfer(upload, "すべてのファイル", P0902.PROCESS_MODE.FTP_UPLOAD, target, P0902.UPLOAD_MODE.ALL_UPDATE);
+				AddTransfer(upload, "サーバのデータを削除してすべてのファイル", P0902.PROCESS_MODE.FTP_UPLOAD, target, P0902.UPLOAD_MODE.ALL_DELETE_UPLOAD);
+				ftp.DropDownItems.Add(upload);
+			}
+			AddTransfer(ftp, "ダウンロード", P0902.PROCESS_MODE.FTP_DOWNLOAD, P0902.TARGET_SITE.MAIN_SITE, P0902.UPLOAD_MODE.UPDATE_OVERWRITE);
+			ToolStripMenuItem delete = new ToolStripMenuItem("サーバデータの削除");
+			AddTransfer(delete, "本番サイト", P0902.PROCESS_MODE.FTP_DELETE, P0902.TARGET_SITE.MAIN_SITE, P0902.UPLOAD_MODE.UPDATE_OVERWRITE);
+			AddTransfer(delete, "テストサイト", P0902.PROCESS_MODE.FTP_DELETE, P0902.TARGET_SITE.TEST_SITE, P0902.UPLOAD_MODE.UPDATE_OVERWRITE);
+			AddTransfer(delete, "本番サイトとテストサイト", P0902.PROCESS_MODE.FTP_DELETE, P0902.TARGET_SITE.ALL_SITE, P0902.UPLOAD_MODE.UPDATE_OVERWRITE);
+			ftp.DropDownItems.Add(delete);
+			AddTransfer(ftp, "サイトの閉鎖", P0902.PROCESS_MODE.FTP_SITE_CLOSE, P0902.TARGET_SITE.CLOSE_SITE, P0902.UPLOAD_MODE.UPDATE_OVERWRITE);
+			AddTransfer(ftp, "ブログのアップロード", P0902.PROCESS_MODE.FTP_BLOG_UPLOAD, P0902.TARGET_SITE.MAIN_SITE, P0902.UPLOAD_MODE.UPDATE_OVERWRITE);
+			AddTransfer(ftp, "ローカルデータの削除", P0902.PROCESS_MODE.LOCAL_DELETE, P0902.TARGET_SITE.MAIN_SITE, P0902.UPLOAD_MODE.UPDATE_OVERWRITE);
+			AddTransfer(ftp, "未使用ファイル調査", P0902.PROCESS_MODE.UNUSED_FILE, P0902.TARGET_SITE.MAIN_SITE, P0902.UPLOAD_MODE.UPDATE_OVERWRITE);
+			return ftp;
+		}
+
+		private void AddTransfer(ToolStripMenuItem parent, string text, P0902.PROCESS_MODE mode, P0902.TARGET_SITE target, P0902.UPLOAD_MODE uploadMode)
+		{
+			string title = parent.Text == "FTP" ? text : parent.Text + "（" + text + "）";
+			parent.DropDownItems.Add(text, null, delegate { RunTransfer(mode, target, uploadMode, title); });
+		}
+
+		/// <summary>
+		/// Runs an FTP job of the current site in the transfer dialog, with the site's server
+		/// settings and its folder, and returns the dialog's result. The unused-file survey then
+		/// shows the files it found.
+		/// </summary>
+		public DialogResult RunTransfer(P0902.PROCESS_MODE mode, P0902.TARGET_SITE target, P0902.UPLOAD_MODE uploadMode, string title)
+		{
+			if (AdvanceProperties.SiteId == string.Empty)
+				return DialogResult.None;
+			S0603Data server = S0603Logic.GetServerData();
+			string site = Path.Combine(new DirectoryInfo(AdvanceProperties.AppPath).Parent.FullName, "site", server.FolderName);
+			using (P0902 transfer = new P0902())
+			{
+				transfer.TitleWindow = title;
+				transfer.TitleMain = title;
+				transfer.TitleRate = "進捗";
+				transfer.FtpServer = server.FTPAddr;
+				transfer.FtpUser = server.FTPID;
+				transfer.FtpPassword = server.PASSWD;
+				transfer.FtpHtmlDir = server.HTMLInitFolder;
+				transfer.FtpSslDir = server.SSLInitFolder;
+				transfer.FtpSiteMaxCapacity = server.MaxCapaSite;
+				transfer.Mode = mode;
+				transfer.TargetSite = target;
+				transfer.UploadMode = uploadMode;
+				transfer.LocalSitePath = mode == P0902.PROCESS_MODE.LOCAL_DELETE ? site
+					: mode == P0902.PROCESS_MODE.FTP_BLOG_UPLOAD ? Path.Combine(site, "server", "www", P0902.BLOG_DIRECTORY)
+					: Path.Combine(site, "server");
+				DialogResult result = transfer.ShowDialog(this);
+				if (mode == P0902.PROCESS_MODE.UNUSED_FILE && result == DialogResult.OK)
+				{
+					string files = string.Empty;
+					foreach (P0902Data file in transfer.FileList)
+						files += file.ServerFullPath + Environment.NewLine;
+					MessageBox.Show(files == string.Empty ? "未使用のファイルはありません。" : files, title);
+				}
+				return result;
+			}
 		}
 
 		public void SetSiteName(string siteName)

@@ -15,6 +15,7 @@ namespace CsTests
 	{
 		private readonly Timer timer = new Timer { Interval = 50 };
 		private readonly Queue<Action<Form>> steps;
+		private static readonly Dictionary<Action<Form>, Func<Form, bool>> conditions = new Dictionary<Action<Form>, Func<Form, bool>>();
 		private readonly HashSet<Form> running = new HashSet<Form>();
 		public readonly List<string> Titles = new List<string>();
 
@@ -28,7 +29,8 @@ namespace CsTests
 		private void Step()
 		{
 			Form top = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible && f.DialogResult == DialogResult.None && !running.Contains(f));
-			if (top == null || steps.Count == 0)
+			Func<Form, bool> ready;
+			if (top == null || steps.Count == 0 || (conditions.TryGetValue(steps.Peek(), out ready) && !ready(top)))
 				return;
 			running.Add(top);
 			Titles.Add(top.Text);
@@ -51,6 +53,14 @@ namespace CsTests
 		public void Dispose()
 		{
 			timer.Dispose();
+		}
+
+		/// <summary>A step that waits until ready holds for the top window.</summary>
+		public static Action<Form> When(Func<Form, bool> ready, Action<Form> step)
+		{
+			Action<Form> conditional = f => step(f);
+			conditions[conditional] = ready;
+			return conditional;
 		}
 
 		/// <summary>A step that presses the window's button of that name (or text).</summary>
