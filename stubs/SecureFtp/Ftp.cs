@@ -235,7 +235,14 @@ namespace Dart.PowerTCP.SecureFtp
 		public Listing List(string remotePath, bool full)
 		{
 			string command = (full ? "LIST" : "NLST") + (string.IsNullOrEmpty(remotePath) ? string.Empty : " " + remotePath);
-			return Run(async token => new Listing(await client.ExecuteDownloadText(command, token)), false);
+			return Run(async token =>
+			{
+				List<string> lines = await client.ExecuteDownloadText(command, token);
+				// FluentFTP puts a header line of its own before the server's lines.
+				if (lines.Count > 0 && lines[0] == "Lines captured:")
+					lines.RemoveAt(0);
+				return new Listing(lines);
+			}, false);
 		}
 
 		/// <summary>Aborts the call that is running; later calls work again.</summary>
@@ -295,18 +302,14 @@ namespace Dart.PowerTCP.SecureFtp
 				}
 			});
 			Wait(task);
-			try
-			{
-				return task.GetAwaiter().GetResult();
-			}
-			catch (FtpCommandException e)
-			{
-				throw new ProtocolException(e.CompletionCode + " " + e.Message, e);
-			}
-			catch (OperationCanceledException e)
-			{
-				throw new ProtocolException("Aborted", e);
-			}
+			if (task.Status == TaskStatus.RanToCompletion)
+				return task.Result;
+			Exception error = task.Exception == null ? null : task.Exception.Flatten().InnerExceptions[0];
+			if (error is FtpCommandException)
+				throw new ProtocolException(error.Message, error);
+			if (task.IsCanceled || error is OperationCanceledException)
+				throw new ProtocolException("Aborted", error);
+			throw error;
 		}
 
 		private void Wait(Task task)
@@ -315,7 +318,7 @@ namespace Dart.PowerTCP.SecureFtp
 			{
 				if (DoEvents)
 					Application.DoEvents();
-				task.Wait(10);
+				((IAsyncResult)task).AsyncWaitHandle.WaitOne(10);
 			}
 		}
 
