@@ -38,6 +38,24 @@ namespace CsTests
 		}
 
 		[Fact]
+		public void AnUploadRecordIsWrittenAndReadBackWithEachColumnType()
+		{
+			DateTime stamp = new DateTime(2024, 5, 6, 7, 8, 9).AddTicks(1234567);
+			P0902List files = new P0902List { new P0902Data { Name = "index.html", LocalFullPath = "/site/www/index.html", ServerFullPath = "/www/index.html", Type = Dart.PowerTCP.SecureFtp.EntryType.File, FileSize = 1234, LastUpdate = stamp } };
+			new P0902Logic().SetSiteFileInfo(new P0902List(), files, new P0902List(), new P0902List(), P0902.TARGET_SITE.TEST_SITE);
+
+			P0902Data read = Assert.Single(new P0902Logic().GetSiteFileInfo(P0902.TARGET_SITE.TEST_SITE));
+			Assert.Equal("index.html", read.Name);
+			Assert.Equal("/site/www/index.html", read.LocalFullPath);
+			Assert.Equal("/www/index.html", read.ServerFullPath);
+			Assert.Equal(Dart.PowerTCP.SecureFtp.EntryType.File, read.Type);
+			Assert.Equal(1234L, read.FileSize);
+			Assert.Equal(stamp, read.LastUpdate);
+			Assert.Equal(false, TestDatabase.Scalar("SELECT UPDATE_FLG FROM DT_SITE_FILE"));
+			Assert.Empty(new P0902Logic().GetSiteFileInfo(P0902.TARGET_SITE.MAIN_SITE));
+		}
+
+		[Fact]
 		public void AMissingRowIsAnAdvanceException()
 		{
 			Assert.Throws<AdvanceException>(() => new DtModeSelectDataAccess().GetModeSelectInfo(8));
