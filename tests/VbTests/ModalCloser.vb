@@ -1,33 +1,41 @@
 ''' <summary>
-''' Closes each modal window (message boxes and dialogs) that the code under test opens, with the
-''' answers given in order, and records the titles of the windows it closed.
+''' Closes the windows that the code under test opens and waits on (dialogs and message boxes, and
+''' any other window that Picks chooses), with the answers given in order, and records their
+''' titles. The closing runs outside the timer's tick, so a window whose BeforeClose opens another
+''' modal window gets that one closed too.
 ''' </summary>
 Public Class ModalCloser
     Implements IDisposable
 
     Private ReadOnly ticker As New Timer()
     Private ReadOnly answers As Queue(Of DialogResult)
+    Private ReadOnly handled As New HashSet(Of Form)
     Public ReadOnly Titles As New List(Of String)
+    ''' <summary>Which windows to close; by default every modal one.</summary>
+    Public Picks As Func(Of Form, Boolean) = Function(f) f.Modal
     ''' <summary>Called with each window before it is closed, for example to fill in its fields.</summary>
     Public BeforeClose As Action(Of Form)
 
     Public Sub New(ByVal ParamArray answerList() As DialogResult)
         answers = New Queue(Of DialogResult)(answerList)
         ticker.Interval = 100
-        AddHandler ticker.Tick, AddressOf CloseModal
+        AddHandler ticker.Tick, AddressOf CloseWindow
         ticker.Start()
     End Sub
 
-    Private Sub CloseModal(ByVal sender As Object, ByVal e As EventArgs)
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If f.Modal Then
-                Titles.Add(f.Text)
-                If BeforeClose IsNot Nothing Then BeforeClose(f)
-                f.DialogResult = If(answers.Count > 0, answers.Dequeue(), DialogResult.OK)
-                f.Close()
-                Exit For
-            End If
-        Next
+    Private Sub CloseWindow(ByVal sender As Object, ByVal e As EventArgs)
+        Dim target As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(
+            Function(f) f.Visible AndAlso Not handled.Contains(f) AndAlso Picks(f))
+        If target Is Nothing Then Return
+        handled.Add(target)
+        Titles.Add(target.Text)
+        Dim answer As DialogResult = If(answers.Count > 0, answers.Dequeue(), DialogResult.OK)
+        target.BeginInvoke(CType(Sub()
+                                     If BeforeClose IsNot Nothing Then BeforeClose(target)
+                                     If target.IsDisposed OrElse Not target.Visible Then Return
+                                     target.DialogResult = answer
+                                     target.Close()
+                                 End Sub, MethodInvoker))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
