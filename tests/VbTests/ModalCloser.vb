@@ -10,6 +10,7 @@ Public Class ModalCloser
     Private ReadOnly ticker As New Timer()
     Private ReadOnly answers As Queue(Of DialogResult)
     Private ReadOnly handled As New HashSet(Of Form)
+    Private waiting As Form
     Public ReadOnly Titles As New List(Of String)
     ''' <summary>Which windows to close; by default every modal one.</summary>
     Public Picks As Func(Of Form, Boolean) = Function(f) f.Modal
@@ -26,15 +27,20 @@ Public Class ModalCloser
     Private Sub CloseWindow(ByVal sender As Object, ByVal e As EventArgs)
         Dim target As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(
             Function(f) f.Visible AndAlso Not handled.Contains(f) AndAlso Picks(f))
-        If target Is Nothing Then Return
+        ' A window is closed on the tick after the one that first saw it, once it is fully shown.
+        If target Is Nothing OrElse target IsNot waiting Then
+            waiting = target
+            Return
+        End If
         handled.Add(target)
         Titles.Add(target.Text)
         Dim answer As DialogResult = If(answers.Count > 0, answers.Dequeue(), DialogResult.OK)
         target.BeginInvoke(CType(Sub()
                                      If BeforeClose IsNot Nothing Then BeforeClose(target)
                                      If target.IsDisposed OrElse Not target.Visible Then Return
-                                     target.DialogResult = answer
-                                     target.Close()
+                                     ' A modal window closes on its result alone; a second close
+                                     ' request could end the next modal window instead.
+                                     If target.Modal Then target.DialogResult = answer Else target.Close()
                                  End Sub, MethodInvoker))
     End Sub
 
