@@ -49,6 +49,8 @@ namespace CsTests
 		[Fact]
 		public void TheFirstMatchingPermissionWins()
 		{
+			FTPProcess.ClearFilePermission();
+			FTPProcess.ClearDirPermission();
 			try
 			{
 				FTPProcess.AddFilePermission(@"\.cgi$", "755");
@@ -61,6 +63,7 @@ namespace CsTests
 			finally
 			{
 				FTPProcess.ClearFilePermission();
+				FTPProcess.ClearDirPermission();
 			}
 		}
 
