@@ -19,18 +19,8 @@ namespace SHARP.Advance.Win.UserInterface
 		{
 			rdoNormal = new RadioButton { Name = "rdoNormal", Text = "ノーマルモード", Location = new Point(24, 16), AutoSize = true };
 			rdoAdvance = new RadioButton { Name = "rdoAdvance", Text = "アドバンスモード", Location = new Point(24, 44), AutoSize = true };
-			Button btnOk = new Button { Name = "btnOk", Text = "OK", Location = new Point(72, 84), Size = new Size(80, 27) };
-			Button btnCancel = new Button { Name = "btnCancel", Text = "キャンセル", Location = new Point(160, 84), Size = new Size(80, 27), DialogResult = DialogResult.Cancel };
-			btnOk.Click += new EventHandler(btnOk_Click);
-			Controls.AddRange(new Control[] { rdoNormal, rdoAdvance, btnOk, btnCancel });
-			AcceptButton = btnOk;
-			CancelButton = btnCancel;
-			ClientSize = new Size(256, 124);
-			FormBorderStyle = FormBorderStyle.FixedDialog;
-			MaximizeBox = false;
-			MinimizeBox = false;
-			StartPosition = FormStartPosition.CenterParent;
-			Text = "モードの選択";
+			Controls.AddRange(new Control[] { rdoNormal, rdoAdvance });
+			ArrangeDialog("モードの選択", new Size(256, 124), new Point(72, 84)).Click += new EventHandler(btnOk_Click);
 			rdoNormal.Checked = AdvanceProperties.EditMode == "N";
 			rdoAdvance.Checked = !rdoNormal.Checked;
 		}

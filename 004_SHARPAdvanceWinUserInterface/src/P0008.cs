@@ -16,18 +16,8 @@ namespace SHARP.Advance.Win.UserInterface
 		public P0008()
 		{
 			Label label = new Label { Text = "新しいサイトを作成します。\nサイトの設定はこの後の画面で行います。", Location = new Point(16, 16), Size = new Size(260, 36) };
-			Button btnOk = new Button { Name = "btnOk", Text = "OK", Location = new Point(104, 64), Size = new Size(80, 27) };
-			Button btnCancel = new Button { Name = "btnCancel", Text = "キャンセル", Location = new Point(192, 64), Size = new Size(80, 27), DialogResult = DialogResult.Cancel };
-			btnOk.Click += new EventHandler(btnOk_Click);
-			Controls.AddRange(new Control[] { label, btnOk, btnCancel });
-			AcceptButton = btnOk;
-			CancelButton = btnCancel;
-			ClientSize = new Size(288, 104);
-			FormBorderStyle = FormBorderStyle.FixedDialog;
-			MaximizeBox = false;
-			MinimizeBox = false;
-			StartPosition = FormStartPosition.CenterParent;
-			Text = "サイトの新規作成";
+			Controls.Add(label);
+			ArrangeDialog("サイトの新規作成", new Size(288, 104), new Point(104, 64)).Click += new EventHandler(btnOk_Click);
 		}
 
 		private void btnOk_Click(object sender, EventArgs e)

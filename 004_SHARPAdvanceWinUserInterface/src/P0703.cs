@@ -18,18 +18,8 @@ namespace SHARP.Advance.Win.UserInterface
 		{
 			Label label = new Label { Text = "パスワード", Location = new Point(16, 20), AutoSize = true };
 			txtPassword = new TextBox { Name = "txtPassword", Location = new Point(96, 16), Size = new Size(160, 19), UseSystemPasswordChar = true };
-			Button btnOk = new Button { Name = "btnOk", Text = "OK", Location = new Point(88, 56), Size = new Size(80, 27) };
-			Button btnCancel = new Button { Name = "btnCancel", Text = "キャンセル", Location = new Point(176, 56), Size = new Size(80, 27), DialogResult = DialogResult.Cancel };
-			btnOk.Click += new EventHandler(btnOk_Click);
-			Controls.AddRange(new Control[] { label, txtPassword, btnOk, btnCancel });
-			AcceptButton = btnOk;
-			CancelButton = btnCancel;
-			ClientSize = new Size(272, 96);
-			FormBorderStyle = FormBorderStyle.FixedDialog;
-			MaximizeBox = false;
-			MinimizeBox = false;
-			StartPosition = FormStartPosition.CenterParent;
-			Text = "パスワードの確認";
+			Controls.AddRange(new Control[] { label, txtPassword });
+			ArrangeDialog("パスワードの確認", new Size(272, 96), new Point(88, 56)).Click += new EventHandler(btnOk_Click);
 		}
 
 		private void btnOk_Click(object sender, EventArgs e)
