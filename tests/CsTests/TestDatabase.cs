@@ -24,31 +24,20 @@ namespace CsTests
 
 		public static void Execute(string sql, params object[] values)
 		{
-			using (SqliteConnection connection = Open())
-			using (SqliteCommand command = new SqliteCommand(sql, connection))
-			{
-				foreach (object value in values)
-					command.Parameters.Add(new SqliteParameter { Value = value });
-				command.ExecuteNonQuery();
-			}
+			Scalar(sql, values);
 		}
 
+		/// <summary>Runs the SQL with its ? values bound by position and returns the first cell, if any.</summary>
 		public static object Scalar(string sql, params object[] values)
 		{
-			using (SqliteConnection connection = Open())
+			using (SqliteConnection connection = new SqliteConnection("Data Source=" + File))
 			using (SqliteCommand command = new SqliteCommand(sql, connection))
 			{
+				connection.Open();
 				foreach (object value in values)
 					command.Parameters.Add(new SqliteParameter { Value = value });
 				return command.ExecuteScalar();
 			}
-		}
-
-		private static SqliteConnection Open()
-		{
-			SqliteConnection connection = new SqliteConnection("Data Source=" + File);
-			connection.Open();
-			return connection;
 		}
 	}
 }
