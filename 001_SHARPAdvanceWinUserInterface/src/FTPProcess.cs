@@ -368,6 +368,12 @@ namespace SHARP.Advance.Win.UserInterface
 
         public bool DoCwd(string dir)
         {
+            // An empty folder names no folder; a bare CWD would take many servers to the
+            // account's root.
+            if (dir == string.Empty)
+            {
+                return false;
+            }
             try
             {
                 this.ftpTransfer.Invoke(FtpCommand.Cwd, dir);

@@ -401,8 +401,8 @@ namespace SHARP.Advance.Win.UserInterface
 
                 // FTPパス取得
                 this.ftpSslPath      = ftpSslDir;
-                // The staging SSL root, for example "/ssl/test_".
-                this.ftpTestSslPath  = ftpSslDir + FTP_DIR_SEPARATOR + TEST_DIRECTORY;
+                // The staging SSL root, for example "/ssl/test_"; none without an SSL folder.
+                this.ftpTestSslPath  = ftpSslDir == string.Empty ? string.Empty : ftpSslDir + FTP_DIR_SEPARATOR + TEST_DIRECTORY;
             }
         }
 
@@ -2079,6 +2079,8 @@ namespace SHARP.Advance.Win.UserInterface
         /// <returns></returns>
         private bool Site_LocalDataUpload(string localPath, string serverPath, P0902List local_dir, P0902List local_file)
         {
+            // An empty server folder names no folder, so nothing is uploaded in its place.
+            if (serverPath == string.Empty) return true;
             // The target root itself, such as a staging root removed by an earlier live upload,
             // must exist before its subfolders can be made.
             if (local_dir.Count + local_file.Count > 0 && !ftpProcess.DoMkdir(serverPath)) return false;

@@ -296,6 +296,8 @@ Module Launcher
                 Call TagNaiyouIdou(i, i + 1)
             Next
             Call TagNaiyouDelete(9)                             '   最後の収録項目をクリア
+            ' The ACCESSMAKER tag, removed next, moves down with the later tags.
+            If accessmakerTagIx > wkIx Then accessmakerTagIx -= 1
             ' populate変数の内容を名称に反映
             Call hensu_to_doc()
 
@@ -427,6 +429,8 @@ Module Launcher
         Call DocSave()
 
         '　フォームの解放
+        ' A shown tray icon keeps Mono's main loop running through Application.Exit.
+        F.NotifyIcon1.Visible = False
         System.Windows.Forms.Application.Exit()
         Return
 
@@ -578,9 +582,9 @@ Module Launcher
 
     ''' <summary>
     ''' Scans the command line from the end. Each space closes one argument, and the scan stops at
-    ''' the first "\" or "." met. For "C:\app\run.exe -a -b" the result is hFilename =
-    ''' "C:\app\run.exe" and hArguments = {"-a", "-b"}. When no argument is found, hArguments is not
-    ''' assigned.
+    ''' the first "\", platform directory separator or "." met. For "C:\app\run.exe -a -b" the
+    ''' result is hFilename = "C:\app\run.exe" and hArguments = {"-a", "-b"}. When no argument is
+    ''' found, hArguments is not assigned.
     ''' </summary>
     Sub GetArguments(ByVal hstring As String, ByRef hFilename As String, ByRef hArguments() As String)
         ' 全部の文字列から　Filename　と　Arguments　を分離する
@@ -628,7 +632,7 @@ Module Launcher
                         hFilename = hstring.Substring(0, wkX - 1)
                     End If
                     wkArgument = ""
-                Case "\"
+                Case "\", IO.Path.DirectorySeparatorChar
                     '    ディレクトリ区切り記号に出会った場合、その手前までをfilename とする
                     '    argumentsは、なし
                     Exit Do

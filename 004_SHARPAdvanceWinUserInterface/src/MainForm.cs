@@ -1,5 +1,7 @@
 using System;
+using System.Drawing;
 using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 
 using SHARP.Advance.Win.Common;
@@ -14,6 +16,9 @@ namespace SHARP.Advance.Win.UserInterface
 	public class MainForm : Form, IFormParent
 	{
 		public const string TITLE = "ais1";
+
+		/// <summary>The site settings screen while it is open; there is one at a time.</summary>
+		private S0603 settings;
 
 		public MainForm()
 		{
@@ -32,12 +37,22 @@ namespace SHARP.Advance.Win.UserInterface
 			Shown += delegate { OpenSiteSelection(); };
 		}
 
-		/// <summary>Opens site selection; a new site goes on to its settings.</summary>
+		/// <summary>
+		/// Opens site selection; a new site goes on to its settings. Closed with anything but OK,
+		/// it leaves no current site, as its cancel button does. The title names a selected site
+		/// only, as P0001 sets it.
+		/// </summary>
 		public void OpenSiteSelection()
 		{
+			Text = TITLE;
 			using (P0001 p = new P0001())
 			{
-				if (p.ShowDialog(this) == DialogResult.OK && AdvanceProperties.EditMode == "A"
+				if (p.ShowDialog(this) != DialogResult.OK)
+				{
+					AdvanceProperties.SiteId = string.Empty;
+					AdvanceProperties.EditMode = string.Empty;
+				}
+				else if (AdvanceProperties.EditMode == "A"
 					&& new DtSiteSaveDataAccess().GetSiteFolderName(AdvanceUtil.ConvInt(AdvanceProperties.SiteId)) == string.Empty)
 				{
 					OpenSiteSettings();
@@ -45,14 +60,26 @@ namespace SHARP.Advance.Win.UserInterface
 			}
 		}
 
-		/// <summary>Opens the site server settings of the current site inside the main window.</summary>
+		/// <summary>
+		/// Opens the site server settings of the current site inside the main window, or brings
+		/// the open one to the front.
+		/// </summary>
 		public S0603 OpenSiteSettings()
 		{
 			if (AdvanceProperties.SiteId == string.Empty)
 				return null;
-			S0603 settings = new S0603();
+			if (settings != null && !settings.IsDisposed)
+			{
+				settings.Activate();
+				return settings;
+			}
+			settings = new S0603();
 			settings.MdiParent = this;
 			settings.Show();
+			// The main window grows where needed to show the whole screen, whose size follows
+			// the font.
+			Size room = Controls.OfType<MdiClient>().Single().ClientSize;
+			Size += new Size(Math.Max(0, settings.Right - room.Width), Math.Max(0, settings.Bottom - room.Height));
 			return settings;
 		}
 
@@ -106,7 +133,7 @@ namespace SHARP.Advance.Win.UserInterface
 				transfer.FtpUser = server.FTPID;
 				transfer.FtpPassword = server.PASSWD;
 				transfer.FtpHtmlDir = server.HTMLInitFolder;
-				transfer.FtpSslDir = server.SSLInitFolder;
+				transfer.FtpSslDir = server.SSLUse ? server.SSLInitFolder : string.Empty;
 				transfer.FtpSiteMaxCapacity = server.MaxCapaSite;
 				transfer.Mode = mode;
 				transfer.TargetSite = target;

@@ -1,5 +1,7 @@
 using System;
+using System.Drawing;
 using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 using SHARP.Advance.Win.Common;
 using SHARP.Advance.Win.UserInterface;
@@ -146,6 +148,36 @@ namespace CsTests
 				Assert.Equal(1L, TestDatabase.Scalar("SELECT COUNT(*) FROM " + table + " WHERE SITE_ID = 5"));
 			Assert.Equal(string.Empty, new DtSiteSaveDataAccess().GetSiteFolderName(5));
 			Assert.IsType<S0603>(Assert.Single(main.MdiChildren));
+		}
+
+		[Fact]
+		public void ClosingSiteSelectionOtherThanByOkLeavesNoCurrentSite()
+		{
+			AddSite(1, "Shop", "shop", "N", true, "S");
+			main.SetSiteName("Old");
+			using (ModalDriver driver = new ModalDriver(Pick("Shop", "btnSelect"), Press("btnCancel"), f => f.Close()))
+			{
+				main.OpenSiteSelection();
+				Assert.Equal(new[] { "サイト選択", "パスワードの確認", "サイト選択" }, driver.Titles.ToArray());
+			}
+			Assert.Equal(string.Empty, AdvanceProperties.SiteId);
+			Assert.Equal(string.Empty, AdvanceProperties.EditMode);
+			Assert.Equal(MainForm.TITLE, main.Text);
+			Assert.Null(main.OpenSiteSettings());
+		}
+
+		[Fact]
+		public void ASecondSettingsClickGivesTheOpenScreenWhichFitsTheMainWindow()
+		{
+			AddSite(1, "Shop", "shop", "N", false, "");
+			AdvanceProperties.SiteId = "1";
+			S0603 settings = main.OpenSiteSettings();
+			Assert.Same(settings, main.OpenSiteSettings());
+			Assert.Single(main.MdiChildren);
+			Size room = main.Controls.OfType<MdiClient>().Single().ClientSize;
+			Assert.True(new Rectangle(Point.Empty, room).Contains(settings.Bounds), room + " " + settings.Bounds);
+			settings.Close();
+			Assert.NotSame(settings, main.OpenSiteSettings());
 		}
 
 		[Fact]

@@ -24,7 +24,7 @@ namespace CsTests
 		{
 			TestDatabase.Create();
 			SiteSelectionTests.AddSite(1, "Shop", "shop", "N", false, "");
-			TestDatabase.Execute("UPDATE DT_SERVER SET FTP_ADDR = '127.0.0.1', FTPID = 'ais1', PASSWD = 'ais1pass', HTML_INIT_FOLDER = 'www', SSL_SITE_INIT_FOLDER = 'ssl', MAX_CAPA_SITE = 100");
+			TestDatabase.Execute("UPDATE DT_SERVER SET FTP_ADDR = '127.0.0.1', FTPID = 'ais1', PASSWD = 'ais1pass', HTML_INIT_FOLDER = 'www', SSL_USE = 1, SSL_SITE_INIT_FOLDER = 'ssl', MAX_CAPA_SITE = 100");
 			TestDatabase.Execute("DELETE FROM DT_SITE_FILE");
 			AdvanceProperties.SiteId = "1";
 			AdvanceProperties.AppPath = Path.Combine(root, "sys") + Path.DirectorySeparatorChar;
@@ -189,6 +189,19 @@ namespace CsTests
 			Assert.Equal(mainStays, File.Exists(Server("www/sub/page.html")));
 			Assert.Equal(testStays, File.Exists(Server("www/test_/sub/page.html")));
 			Assert.True(File.Exists(Server("www/blog/entry.html")));
+		}
+
+		[Fact]
+		public void DeletingTheMainSiteOfASiteWithoutSslLeavesTheRestOfTheAccount()
+		{
+			TestDatabase.Execute("UPDATE DT_SERVER SET SSL_USE = 0, SSL_SITE_INIT_FOLDER = ''");
+			PutOnServer("www/sub/page.html", "main");
+			PutOnServer("other_site/keep.txt", "other");
+			PutOnServer("root.txt", "root");
+			Assert.Equal(DialogResult.OK, Run(P0902.PROCESS_MODE.FTP_DELETE, P0902.TARGET_SITE.MAIN_SITE, P0902.UPLOAD_MODE.UPDATE_OVERWRITE));
+			Assert.False(File.Exists(Server("www/sub/page.html")));
+			Assert.True(File.Exists(Server("other_site/keep.txt")));
+			Assert.True(File.Exists(Server("root.txt")));
 		}
 
 		[Fact]

@@ -6,7 +6,8 @@ Public Class LauncherFormTests
     Implements IDisposable
 
     Private ReadOnly settings As New LauncherSettings()
-    Private ReadOnly mark As String = Path.Combine(settings.Folder, "started")
+    Private ReadOnly program As String = Path.Combine(settings.Folder, "my tools", "hello")
+    Private ReadOnly mark As String = program & ".args"
     Private form As Form_Launcher
 
     Public Sub New()
@@ -14,7 +15,10 @@ Public Class LauncherFormTests
         kousei_hyouji_ichi = "B"
         kousei_yori_houkou = "left"
         kousei_tag_programname(1, 0) = "Touch"
-        kousei_tag_programid(1, 0) = "/bin/touch " & mark
+        Directory.CreateDirectory(Path.GetDirectoryName(program))
+        File.WriteAllText(program, "#!/bin/sh" & vbLf & "echo ""$@"" > ""$0.args""" & vbLf)
+        Process.Start("chmod", "+x """ & program & """").WaitForExit()
+        kousei_tag_programid(1, 0) = program & " a b"
         kousei_tag_programname(1, 1) = "Other"
         kousei_tag_programid(1, 1) = "/bin/true"
         form = New Form_Launcher()
@@ -70,13 +74,18 @@ Public Class LauncherFormTests
 
         Mouse("Down", MouseButtons.Left, Center(Slot("Tags", 1)))
         Assert.Equal(1, TagsIndex)
-        Mouse("Down", MouseButtons.Left, Center(Slot("Icons", 0)))
+        ' A program that cannot be started is reported in a message box.
+        Using closer As New ModalCloser()
+            Mouse("Down", MouseButtons.Left, Center(Slot("Icons", 0)))
+            Assert.Empty(closer.Titles)
+        End Using
         Dim waited As Integer = 0
         While Not File.Exists(mark) And waited < 100
             Threading.Thread.Sleep(50)
             waited += 1
         End While
-        Assert.True(File.Exists(mark))
+        Threading.Thread.Sleep(100)
+        Assert.Equal("a b", File.ReadAllText(mark).Trim())
 
         Cursor.Position = New Point(form.Left + Center(Slot("Icons", 1)).X, form.Top + Center(Slot("Icons", 1)).Y)
         LauncherSettings.CallPrivate(form, "ToolTipSet")

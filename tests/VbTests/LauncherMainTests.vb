@@ -41,14 +41,17 @@ Public Class LauncherMainTests
             Assert.False(File.Exists(module_kousei.appConfigPath))
 
             ' Registered (the state a valid serial leaves): the old launcher's settings are taken
-            ' over, the tag of an uninstalled product goes, and the main program's tag comes.
+            ' over, the tags of both uninstalled products go, the user's tag and its icon stay, and
+            ' the main program's tag comes.
             ais1.SetValues("ais1SNo", "1", "ais1Dir", "/opt/ais1")
             Dim old As String = Path.Combine(settings.Folder, "old")
             flasm.SetValues("FlasmSNo", "0", "FlasmDir", old)
             Directory.CreateDirectory(Path.Combine(old, "Launcher"))
             Dim oldFile As String = String.Join(vbLf, module_kousei.KaranoNaiyo) _
                 .Replace("""tag_title*********01"" value=""""", """tag_title*********01"" value=""FLASMMAKER""") _
-                .Replace("""tag_title*********02"" value=""""", """tag_title*********02"" value=""Tools""")
+                .Replace("""tag_title*********02"" value=""""", """tag_title*********02"" value=""ACCESSMAKER""") _
+                .Replace("""tag_title*********03"" value=""""", """tag_title*********03"" value=""Tools""") _
+                .Replace("""tag_programid*****0301"" value=""""", """tag_programid*****0301"" value=""/bin/true""")
             File.WriteAllText(Path.Combine(old, "Launcher", "Launcher.ini"), oldFile)
             Using closer As New ModalCloser()
                 closer.Picks = Function(f) TypeOf f Is Form_Launcher
@@ -57,7 +60,9 @@ Public Class LauncherMainTests
             End Using
             Dim saved As String = File.ReadAllText(module_kousei.appConfigPath)
             Assert.DoesNotContain("FLASMMAKER", saved)
+            Assert.DoesNotContain("ACCESSMAKER", saved)
             Assert.Contains("""tag_title*********01"" value=""Tools""", saved)
+            Assert.Contains("""tag_programid*****0101"" value=""/bin/true""", saved)
             Assert.Contains("""tag_title*********02"" value=""アイスワン""", saved)
             Assert.Contains("""tag_programid*****0201"" value=""/opt/ais1/sys/ais1.exe""", saved)
             Assert.Contains("""tag_programicon***0201"" value=""/opt/ais1/Launcher/Icon/aisone_icon.png""", saved)

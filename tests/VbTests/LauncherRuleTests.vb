@@ -50,7 +50,8 @@ Public Class LauncherRuleTests
     <Theory>
     <InlineData("C:\app\run.exe -a -b", "C:\app\run.exe", "-a|-b")>
     <InlineData("  C:\app\run.exe  ", "C:\app\run.exe", Nothing)>
-    <InlineData("/bin/touch /tmp/mark", "/bin/touch", "/tmp/mark")>
+    <InlineData("/tmp/x/my tools/hello", "/tmp/x/my tools/hello", Nothing)>
+    <InlineData("/tmp/x/my tools/hello a b", "/tmp/x/my tools/hello", "a|b")>
     <InlineData("notepad.exe", "notepad.exe", Nothing)>
     Public Sub GetArgumentsSplitsTheFileFromItsArguments(ByVal line As String, ByVal file As String, ByVal args As String)
         Dim name As String = Nothing
