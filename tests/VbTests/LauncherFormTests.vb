@@ -80,11 +80,11 @@ Public Class LauncherFormTests
             Assert.Empty(closer.Titles)
         End Using
         Dim waited As Integer = 0
-        While Not File.Exists(mark) And waited < 100
+        ' The script's echo ends its line once the arguments are written.
+        While Not (File.Exists(mark) AndAlso File.ReadAllText(mark).EndsWith(vbLf)) And waited < 100
             Threading.Thread.Sleep(50)
             waited += 1
         End While
-        Threading.Thread.Sleep(100)
         Assert.Equal("a b", File.ReadAllText(mark).Trim())
 
         Cursor.Position = New Point(form.Left + Center(Slot("Icons", 1)).X, form.Top + Center(Slot("Icons", 1)).Y)
