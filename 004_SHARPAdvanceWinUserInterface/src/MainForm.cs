@@ -40,10 +40,17 @@ namespace SHARP.Advance.Win.UserInterface
 		/// <summary>
 		/// Opens site selection; a new site goes on to its settings. Closed with anything but OK,
 		/// it leaves no current site, as its cancel button does. The title names a selected site
-		/// only, as P0001 sets it.
+		/// only, as P0001 sets it. An open settings screen belongs to the current site: it is
+		/// closed first, saving or asking as its close does; if it stays open, so does the site.
 		/// </summary>
 		public void OpenSiteSelection()
 		{
+			if (settings != null && !settings.IsDisposed)
+			{
+				settings.Close();
+				if (!settings.IsDisposed)
+					return;
+			}
 			Text = TITLE;
 			using (P0001 p = new P0001())
 			{

@@ -181,6 +181,35 @@ namespace CsTests
 		}
 
 		[Fact]
+		public void TheOpenSettingsScreenClosesBeforeTheSiteCanChange()
+		{
+			AddSite(1, "SiteOne", "one", "N", true, "");
+			AddSite(2, "SiteTwo", "two", "N", true, "");
+			using (new ModalDriver(Pick("SiteTwo", "btnSelect")))
+				main.Show();
+			S0603 settings = main.OpenSiteSettings();
+			Control<TextBox>(settings, "txbPerlPath").Text = "/usr/local/bin/perl";
+
+			// Its close asks about the edits; Cancel keeps the screen, the site and no selection.
+			using (ModalDriver driver = new ModalDriver(Answer(DialogResult.Cancel)))
+			{
+				main.OpenSiteSelection();
+				Assert.Equal(new[] { "ais1 Q005" }, driver.Titles.ToArray());
+			}
+			Assert.False(settings.IsDisposed);
+			Assert.Equal("2", AdvanceProperties.SiteId);
+
+			using (ModalDriver driver = new ModalDriver(Answer(DialogResult.No), Pick("SiteOne", "btnSelect")))
+			{
+				main.OpenSiteSelection();
+				Assert.Equal(new[] { "ais1 Q005", "サイト選択" }, driver.Titles.ToArray());
+			}
+			Assert.True(settings.IsDisposed);
+			Assert.Equal("1", AdvanceProperties.SiteId);
+			Assert.Equal("SiteOne", Control<TextBox>(main.OpenSiteSettings(), "txbSiteName").Text);
+		}
+
+		[Fact]
 		public void DeleteRemovesTheSiteFoldersAndRowsOnly()
 		{
 			AddSite(1, "Shop", "shop", "N", false, "");
