@@ -82,9 +82,11 @@ namespace SHARP.Advance.Win.UserInterface
 			}
 			settings = new S0603();
 			settings.MdiParent = this;
+			// Every screen opens at the top-left corner, not cascaded, so the main window grows
+			// only once, where needed to show the whole screen, whose size follows the font.
+			settings.StartPosition = FormStartPosition.Manual;
+			settings.Location = Point.Empty;
 			settings.Show();
-			// The main window grows where needed to show the whole screen, whose size follows
-			// the font.
 			Size room = Controls.OfType<MdiClient>().Single().ClientSize;
 			Size += new Size(Math.Max(0, settings.Right - room.Width), Math.Max(0, settings.Bottom - room.Height));
 			return settings;

@@ -169,15 +169,21 @@ namespace CsTests
 		[Fact]
 		public void ASecondSettingsClickGivesTheOpenScreenWhichFitsTheMainWindow()
 		{
-			AddSite(1, "Shop", "shop", "N", false, "");
-			AdvanceProperties.SiteId = "1";
+			AddSite(1, "Shop", "shop", "N", true, "");
+			using (new ModalDriver(Pick("Shop", "btnSelect")))
+				main.Show();
 			S0603 settings = main.OpenSiteSettings();
 			Assert.Same(settings, main.OpenSiteSettings());
 			Assert.Single(main.MdiChildren);
 			Size room = main.Controls.OfType<MdiClient>().Single().ClientSize;
 			Assert.True(new Rectangle(Point.Empty, room).Contains(settings.Bounds), room + " " + settings.Bounds);
+			Point place = settings.Location;
+			Size size = main.Size;
 			settings.Close();
-			Assert.NotSame(settings, main.OpenSiteSettings());
+			S0603 next = main.OpenSiteSettings();
+			Assert.NotSame(settings, next);
+			Assert.Equal(place, next.Location);
+			Assert.Equal(size, main.Size);
 		}
 
 		[Fact]
