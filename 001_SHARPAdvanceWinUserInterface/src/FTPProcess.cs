@@ -678,8 +678,8 @@ namespace SHARP.Advance.Win.UserInterface
 
         /// <summary>
         /// Lists a server tree with each folder's files added before its subfolders and each
-        /// directory added before its contents, which suits creating folders in order. Subfolders
-        /// are walked by the Desc variant, so only the top level follows this order.
+        /// directory added before its contents, at every level, which suits creating folders in
+        /// order.
         /// </summary>
         public bool GetServerDirectoryFileAsc(string path, P0902List dir, P0902List file)
         {
@@ -770,10 +770,10 @@ namespace SHARP.Advance.Win.UserInterface
                             data2.Permission = ConvertPermissionsString(entry2.Permissions);
                             data2.LastUpdate = ConvertDateString(entry2.TimeStamp);
                             dir.Add(data2);
-                            // The Desc walk changes the working directory and it is not changed
+                            // The walk changes the working directory and it is not changed
                             // back, so this loop relies on having read the whole listing before
                             // recursing.
-                            this.GetServerDirectoryFileDesc(str2, dir, file);
+                            this.GetServerDirectoryFileAsc(str2, dir, file);
                         }
                     }
                 }

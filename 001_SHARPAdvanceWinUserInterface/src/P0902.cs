@@ -719,12 +719,16 @@ namespace SHARP.Advance.Win.UserInterface
         /// <param name="log"></param>
         private void AddFtpLog(string log)
         {
-            // Appends only when called from another thread. A call made on the UI thread does not
-            // reach the log box through this method.
+            // A call from another thread appends through Invoke; one on the UI thread appends
+            // directly.
             if (InvokeRequired)
             {
                 AddFtpLogDelegate del = new AddFtpLogDelegate(AppendLog);
                 Invoke(del, new object[] { log });
+            }
+            else
+            {
+                AppendLog(log);
             }
         }
 
@@ -835,8 +839,8 @@ namespace SHARP.Advance.Win.UserInterface
             // FTP操作クラスの終了処理
             if (ftpProcess != null)
             {
-                // Release runs only on the normal return path of RunProcess. If an exception is
-                // thrown, the helper is left as it was.
+                // Release runs on both the normal return path and the exception path of
+                // RunProcess.
                 ftpProcess.Release();
             }
         }
@@ -1044,12 +1048,15 @@ namespace SHARP.Advance.Win.UserInterface
             }
             catch (Exception ex)
             {
-                // The exception message also goes to the on-screen log through AddFtpLog. That
-                // call writes only when it is made from a non-UI thread.
+                // The exception message also goes to the on-screen log through AddFtpLog.
                 log.Error(ex.Message);
                 AdvanceMessageBox msg = new AdvanceMessageBox();
                 msg.ShowUnKnownError(this);
                 AddFtpLog(ex.Message);
+                if (mode != PROCESS_MODE.LOCAL_DELETE)
+                {
+                    ReleaseFtpControl();
+                }
             }
             finally
             {

@@ -51,11 +51,12 @@ namespace SHARP.Advance.Win.UserInterface
         /// <returns></returns>
         public P0902List GetSiteFileInfo(P0902.TARGET_SITE mode)
         {
-            // Any mode other than MAIN_SITE, including ALL_SITE, reads the test area ("T").
+            // MAIN_SITE and ALL_SITE read the main area ("M"), where their uploads are recorded;
+            // any other mode reads the test area ("T").
             P0902DataAccess dac = new P0902DataAccess();
             P0902List rtnList = new P0902List();
             string site_kbn = string.Empty;
-            if (mode == P0902.TARGET_SITE.MAIN_SITE)
+            if (mode == P0902.TARGET_SITE.MAIN_SITE || mode == P0902.TARGET_SITE.ALL_SITE)
             {
                 site_kbn = SITE_KBN_MAIN;
             }

@@ -53,6 +53,10 @@ namespace CsTests
 			Assert.Equal(stamp, read.LastUpdate);
 			Assert.Equal(false, TestDatabase.Scalar("SELECT UPDATE_FLG FROM DT_SITE_FILE"));
 			Assert.Empty(new P0902Logic().GetSiteFileInfo(P0902.TARGET_SITE.MAIN_SITE));
+
+			// An upload to both sites is recorded under the main site and read back from there.
+			new P0902Logic().SetSiteFileInfo(new P0902List(), files, new P0902List(), new P0902List(), P0902.TARGET_SITE.ALL_SITE);
+			Assert.Equal("index.html", Assert.Single(new P0902Logic().GetSiteFileInfo(P0902.TARGET_SITE.ALL_SITE)).Name);
 		}
 
 		[Fact]

@@ -73,7 +73,7 @@ namespace CsTests
 			string root = "/tmp/ais1-ftp/walk";
 			if (Directory.Exists(root))
 				Directory.Delete(root, true);
-			foreach (string file in new[] { "a.html", "sub/b.html", "sub/deep/c.png", "skip/d.html", "other/e.html" })
+			foreach (string file in new[] { "a.html", "sub/b.html", "sub/deep/c.png", "sub/deep/more/f.html", "skip/d.html", "other/e.html" })
 			{
 				Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(root, file)));
 				File.WriteAllText(Path.Combine(root, file), "x");
@@ -84,16 +84,16 @@ namespace CsTests
 
 			P0902List dirs = new P0902List(), files = new P0902List();
 			Assert.True(ftp.GetServerDirectoryFileAsc("/walk", dirs, files));
-			Assert.Equal(new[] { "/walk/sub", "/walk/sub/deep" }, dirs.Select(d => d.ServerFullPath));
-			// Below the top folder the walk goes on descending: a folder's subfolders come first.
-			Assert.Equal(new[] { "/walk/a.html", "/walk/sub/deep/c.png", "/walk/sub/b.html" }, files.Select(f => f.ServerFullPath));
-			Assert.Equal(P0902List.TRANSFER_MODE.BINARY, files[1].TransferMode);
+			// At every level a folder comes before its subfolders and its files before theirs.
+			Assert.Equal(new[] { "/walk/sub", "/walk/sub/deep", "/walk/sub/deep/more" }, dirs.Select(d => d.ServerFullPath));
+			Assert.Equal(new[] { "/walk/a.html", "/walk/sub/b.html", "/walk/sub/deep/c.png", "/walk/sub/deep/more/f.html" }, files.Select(f => f.ServerFullPath));
+			Assert.Equal(P0902List.TRANSFER_MODE.BINARY, files[2].TransferMode);
 			Assert.Equal("644", files[0].Permission);
 
 			dirs.Clear();
 			files.Clear();
 			Assert.True(ftp.GetServerDirectoryFileDesc("/walk", dirs, files));
-			Assert.Equal(new[] { "/walk/sub/deep", "/walk/sub" }, dirs.Select(d => d.ServerFullPath));
+			Assert.Equal(new[] { "/walk/sub/deep/more", "/walk/sub/deep", "/walk/sub" }, dirs.Select(d => d.ServerFullPath));
 
 			// Paths outside the allow list or on the exclude list are never deleted.
 			Assert.True(ftp.DoDelete("/walk/other/e.html"));
