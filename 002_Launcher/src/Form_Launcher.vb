@@ -279,10 +279,10 @@ Public Class Form_Launcher
                             Else
                                 '動作領域内
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X <= CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X <= CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y <= CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -296,10 +296,10 @@ Public Class Form_Launcher
                                 GoTo SYORI
                             Else
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y <= CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -313,10 +313,10 @@ Public Class Form_Launcher
                                 GoTo SYORI
                             Else
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX <= Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX <= Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y <= CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -333,10 +333,10 @@ Public Class Form_Launcher
                                 GoTo SYORI
                             Else
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X <= CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X <= CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -350,10 +350,10 @@ Public Class Form_Launcher
                                 GoTo SYORI
                             Else
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -367,10 +367,10 @@ Public Class Form_Launcher
                                 GoTo SYORI
                             Else
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX <= Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX <= Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -387,10 +387,10 @@ Public Class Form_Launcher
                                 GoTo SYORI
                             Else
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X <= CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X <= CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y <= CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -404,10 +404,10 @@ Public Class Form_Launcher
                                 GoTo SYORI
                             Else
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X <= CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X <= CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -421,10 +421,10 @@ Public Class Form_Launcher
                                 GoTo SYORI
                             Else
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X <= CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X <= CusorPosX And CusorPosX < Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -441,10 +441,10 @@ Public Class Form_Launcher
                                 GoTo SYORI
                             Else
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX <= Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX <= Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y <= CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -458,10 +458,10 @@ Public Class Form_Launcher
                                 GoTo SYORI
                             Else
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX <= Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX <= Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -475,10 +475,10 @@ Public Class Form_Launcher
                                 GoTo SYORI
                             Else
                                 '動作領域内の作業領域外(アイコン・タグ)
-                                If Not (Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX <= Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
+                                If Not ((Me.Left + IconHyojiRyouiki.X < CusorPosX And CusorPosX <= Me.Left + IconHyojiRyouiki.X + IconHyojiRyouiki.Width And _
                                     Me.Top + IconHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + IconHyojiRyouiki.Y + IconHyojiRyouiki.Height) Or _
                                     (Me.Left + TagHyojiRyouiki.X < CusorPosX And CusorPosX < Me.Left + TagHyojiRyouiki.X + TagHyojiRyouiki.Width And _
-                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height) Then
+                                    Me.Top + TagHyojiRyouiki.Y < CusorPosY And CusorPosY < Me.Top + TagHyojiRyouiki.Y + TagHyojiRyouiki.Height)) Then
                                     GoTo SYORI
                                 End If
                             End If
@@ -544,7 +544,9 @@ SYORI:
         'フォーム全体を透過色で塗りつぶす
         Dim grp As Graphics = Me.CreateGraphics()
 
-        grp.FillRectangle(New SolidBrush(Color.FromArgb(1, 1, 1)), 0, 0, Me.Width, Me.Height)
+        Using brush As New SolidBrush(Color.FromArgb(1, 1, 1))
+            grp.FillRectangle(brush, 0, 0, Me.Width, Me.Height)
+        End Using
         grp.Dispose()
     End Sub
 
@@ -593,9 +595,13 @@ SYORI:
             ' For T and B the clear spans the icon area's width, which is at least the strip width
             ' when icons are shown. While the icon area is hidden its size is 0 and nothing is
             ' cleared here.
-            grp.FillRectangle(New SolidBrush(Color.FromArgb(1, 1, 1)), IconHyojiRyouiki.X, TagHyojiRyouiki.Y, IconHyojiRyouiki.Width, TagHyojiRyouiki.Height)
+            Using brush As New SolidBrush(Color.FromArgb(1, 1, 1))
+                grp.FillRectangle(brush, IconHyojiRyouiki.X, TagHyojiRyouiki.Y, IconHyojiRyouiki.Width, TagHyojiRyouiki.Height)
+            End Using
         Else
-            grp.FillRectangle(New SolidBrush(Color.FromArgb(1, 1, 1)), TagHyojiRyouiki.X, IconHyojiRyouiki.Y, TagHyojiRyouiki.Width, IconHyojiRyouiki.Height)
+            Using brush As New SolidBrush(Color.FromArgb(1, 1, 1))
+                grp.FillRectangle(brush, TagHyojiRyouiki.X, IconHyojiRyouiki.Y, TagHyojiRyouiki.Width, IconHyojiRyouiki.Height)
+            End Using
         End If
         grp.Dispose()
     End Sub
@@ -614,7 +620,9 @@ SYORI:
             TagPos.X = TagHyojiRyouiki.X
             TagPos.Y = TagHyojiRyouiki.Y + kousei_tatetag_height * ix1
         End If
-        grp.FillRectangle(New SolidBrush(Color.FromArgb(1, 1, 1)), TagPos.X, TagPos.Y, Tags(ix1).Width, Tags(ix1).Height)
+        Using brush As New SolidBrush(Color.FromArgb(1, 1, 1))
+            grp.FillRectangle(brush, TagPos.X, TagPos.Y, Tags(ix1).Width, Tags(ix1).Height)
+        End Using
         grp.Dispose()
     End Sub
 
@@ -693,6 +701,12 @@ SYORI:
             sf.Dispose()
             brush.Dispose()
         Catch ex As Exception
+            ' A tag that failed to draw still releases what was made for it.
+            If bmp IsNot Nothing Then bmp.Dispose()
+            grp.Dispose()
+            If fnt IsNot Nothing Then fnt.Dispose()
+            If brush IsNot Nothing Then brush.Dispose()
+            sf.Dispose()
         End Try
     End Sub
 
@@ -902,8 +916,10 @@ SYORI:
         ' The enlarged rectangle is painted with the colour sampled from the icon area image, and
         ' then the icon is drawn at normal size. This only hides the enlargement cleanly where the
         ' background is that single colour.
-        grp.FillRectangle(New SolidBrush(savIconColor), CInt(Icons(hix1).X - KakudaiX), CInt(Icons(hix1).Y - KakudaiY), _
-                          CSng(Icons(hix1).Width + KakudaiX * 2), CSng(Icons(hix1).Height + KakudaiY * 2))
+        Using brush As New SolidBrush(savIconColor)
+            grp.FillRectangle(brush, CInt(Icons(hix1).X - KakudaiX), CInt(Icons(hix1).Y - KakudaiY), _
+                              CSng(Icons(hix1).Width + KakudaiX * 2), CSng(Icons(hix1).Height + KakudaiY * 2))
+        End Using
         IconDisplay(hix1)
         grp.Dispose()
     End Sub
@@ -1586,8 +1602,9 @@ SYORI:
                     ' updates.
                     If IconMoveSw = True Then Exit Sub
                     If Not savIconindex = 99 Then
-                        ' Moving onto another icon first restores the previously enlarged one.
-                        If Not i = savIconindex Then Icon_Senobi_modosi(savIconindex)
+                        ' Moving onto another icon first restores the previously enlarged one, so the
+                        ' new one is enlarged below.
+                        If Not i = savIconindex Then Icon_Senobi_modosi(savIconindex) : IconKakudaiSW = (False)
                     End If
                     If IconKakudaiSW = False Then Icon_Senobi(i)                        'アイコン拡大
                     savIconindex = i                                                    '拡大しているアイコンのi値を退避

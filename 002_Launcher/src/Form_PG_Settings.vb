@@ -41,10 +41,12 @@ Public Class Form_PG_Settings
 
     Private Sub IconDisplay()
         ' "0" means the preview comes from the program's own icon. Any other value is the path of
-        ' an image file, and if that file fails to load, the previous preview stays.
+        ' an image file, and if that file fails to load, the previous preview stays. The icon to
+        ' store follows the setting either way; for an image file it is Nothing, as at start.
+        savIconImage = IconSyutoku(TxtPgID.Text, TxtIcon.Text)
         If TxtIcon.Text = "0" Then
             Dim copIcon As Icon = IconSyutoku(TxtPgID.Text, TxtIcon.Text)
-            savIconImage = IconSyutoku(TxtPgID.Text, TxtIcon.Text)
+            Clear_Image(PictIcon)
 
             Try
                 ' The preview gets its own copy, because copIcon is disposed on the next line.
@@ -55,7 +57,10 @@ Public Class Form_PG_Settings
             End Try
         Else
             Try
-                PictIcon.Image = New Bitmap(TxtIcon.Text)
+                ' The previous preview is released once the new image has loaded.
+                Dim bmp As New Bitmap(TxtIcon.Text)
+                Clear_Image(PictIcon)
+                PictIcon.Image = bmp
             Catch ex As Exception
             End Try
         End If
@@ -84,11 +89,11 @@ Public Class Form_PG_Settings
 
         Launcher.GetArguments(TxtPgID.Text, filepath, argu)
 
-        ' Text of five or more characters that starts with "http:" skips the existence check.
-        ' Shorter text is always checked as a file or folder.
+        ' Text of five or more characters that starts with "http:" or "https:" skips the
+        ' existence check. Shorter text is always checked as a file or folder.
         If (filepath.Length < 5) = False Then
 
-            If (filepath.ToString.Substring(0, 5) <> "http:") = True Then
+            If (filepath.ToString.Substring(0, 5) <> "http:") = True And filepath.StartsWith("https:") = False Then
                 If (System.IO.File.Exists(filepath)) = False And (IO.Directory.Exists(filepath)) = False Then
                     MsgBox("ファイルが存在しません。" & vbCr & vbCr & _
                            "正しいプログラムＩＤを入力してください。", MsgBoxStyle.Exclamation, "入力エラー")

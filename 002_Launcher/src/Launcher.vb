@@ -347,6 +347,8 @@ Module Launcher
                     End If
                     Dim wkAISPass As String
                     wkAISPass = RegRead("Software\SHARP\ais1", "ais1Dir")
+                    ' Without a folder value (missing or empty) there is no program path, so no tag is added.
+                    If wkAISPass = "" Then Return
                     If wkAISPass.Substring(wkAISPass.Length - 1) <> IO.Path.DirectorySeparatorChar Then
                         wkAISPass = wkAISPass & IO.Path.DirectorySeparatorChar
                     End If

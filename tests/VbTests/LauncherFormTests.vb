@@ -71,6 +71,10 @@ Public Class LauncherFormTests
         Dim stripOnly As Integer = form.Height
         LauncherSettings.CallPrivate(form, "OnMouseEnter", EventArgs.Empty)
         Assert.True(form.Height > stripOnly)
+        ' A leave reported with the cursor still on the tag strip keeps the icon area.
+        Cursor.Position = New Point(form.Left + Center(Slot("Tags", 0)).X, form.Top + Center(Slot("Tags", 0)).Y)
+        LauncherSettings.CallPrivate(form, "OnMouseLeave", EventArgs.Empty)
+        Assert.True(form.Height > stripOnly)
 
         Mouse("Down", MouseButtons.Left, Center(Slot("Tags", 1)))
         Assert.Equal(1, TagsIndex)

@@ -67,6 +67,20 @@ Public Class LauncherMainTests
             Assert.Contains("""tag_programid*****0201"" value=""/opt/ais1/sys/ais1.exe""", saved)
             Assert.Contains("""tag_programicon***0201"" value=""/opt/ais1/Launcher/Icon/aisone_icon.png""", saved)
             Assert.NotEmpty(Directory.GetFiles(settings.SettingsFolder, "Launcher.ini_*"))
+
+            ' Registered with no folder value: the launcher opens, with no main-program tag.
+            settings.LoadTemplate()
+            ais1.SetValues("ais1SNo", "1")
+            Global.Launcher.Launcher.ais1TagUmu = False
+            Dim closed As New List(Of Type)
+            Using closer As New ModalCloser()
+                closer.Picks = Function(f) f.Modal OrElse TypeOf f Is Form_Launcher
+                closer.BeforeClose = Sub(f) closed.Add(f.GetType())
+                Global.Launcher.Launcher.main()
+            End Using
+            ' The launcher window and no error box (whose title is also "Launcher").
+            Assert.Equal({GetType(Form_Launcher)}, closed)
+            Assert.DoesNotContain("アイスワン", File.ReadAllText(module_kousei.appConfigPath))
         End Using
     End Sub
 End Class

@@ -125,6 +125,7 @@ Public Class LauncherRuleTests
                 Next
             End Using
 
+            IconImage(0, 0) = SystemIcons.Application
             Using form As New Form_PG_Settings()
                 form.Show()
                 form.TxtPgID.Text = "/no/such/program"
@@ -133,6 +134,20 @@ Public Class LauncherRuleTests
                     Assert.Equal({"入力エラー"}, closer.Titles)
                 End Using
                 Assert.Null(kousei_tag_programid(0, 0))
+
+                ' A secure web address is taken; an image file as the icon stores no program icon.
+                Dim png As String = Path.Combine(settings.Folder, "icon.png")
+                Using image As New Bitmap(2, 2)
+                    image.Save(png)
+                End Using
+                form.TxtPgID.Text = "https://example.jp/"
+                form.TxtIcon.Text = png
+                Using closer As New ModalCloser()
+                    form.BtnOK.PerformClick()
+                    Assert.Empty(closer.Titles)
+                End Using
+                Assert.Equal("https://example.jp/", kousei_tag_programid(0, 0))
+                Assert.Null(IconImage(0, 0))
             End Using
 
             Using form As New Form_Tag_Settings()
