@@ -220,6 +220,10 @@ namespace SHARP.Advance.Win.UserInterface
                         // サーバー設定情報をログに出力
                         this.OutputServerDataLog();
 
+                        // As in SaveData, the parent is told the saved site name.
+                        IFormParent fp = (IFormParent)base.MdiParent;
+                        fp.SetSiteName(txbSiteName.Text);
+
                         amb.Show(MESSAGE_ID_I001);
                         
                         // フラグ初期化
@@ -279,6 +283,9 @@ namespace SHARP.Advance.Win.UserInterface
 
                                     // サーバー設定情報をログに出力
                                     this.OutputServerDataLog();
+
+                                    IFormParent fp = (IFormParent)base.MdiParent;
+                                    fp.SetSiteName(txbSiteName.Text);
 
                                     amb.Show(MESSAGE_ID_I001);
 
