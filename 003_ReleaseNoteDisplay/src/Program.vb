@@ -28,6 +28,10 @@ Module Program
 					"アップデートできませんでした", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 				Exit Sub
 			End If
+		Catch ex As Exception When TypeOf ex Is UnauthorizedAccessException OrElse TypeOf ex Is Security.SecurityException
+			' Without the right to write the key the product is still installed, so the reason is shown.
+			MessageBox.Show(ex.Message, "アップデートできませんでした", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+			Exit Sub
 		Catch ex As Exception
 			MessageBox.Show("製品がインストールされていません" & vbCr & _
 					"製品をインストールした後、アップデートを行って下さい", _
