@@ -241,12 +241,24 @@ namespace SHARP.Advance.Win.UserInterface
 				// call.
 				dac.BeginTrans();
 
-				//Delete relation data
-				this._plogic.SiteDataDelete(siteId, dac);
+				try
+				{
+					//Delete relation data
+					this._plogic.SiteDataDelete(siteId, dac);
 
-				//Start job scheduler
-				JobSchedule sc = new JobSchedule();
-				sc.Schedule( "P0001", dac );
+					//Start job scheduler
+					JobSchedule sc = new JobSchedule();
+					sc.Schedule( "P0001", dac );
+				}
+				catch (Exception)
+				{
+					// A failed delete or schedule releases the open transaction and its connection.
+					if (dac.IsTransaction() == true)
+					{
+						dac.Rollback();
+					}
+					throw;
+				}
 
 				//Create data for listbox and get data.
 				this._plogic.InitListBox( this.lsbSite );
