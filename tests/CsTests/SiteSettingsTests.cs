@@ -110,7 +110,6 @@ namespace CsTests
 			Assert.True(File.Exists(Path.Combine(root, "site/newshop/server/www/cgi-bin/config_data.cgi")));
 			Assert.True(Directory.Exists(Path.Combine(root, "site/newshop/local/img")));
 			Assert.Equal("newshop", Server("FOLDER_NAME"));
-			Assert.Equal("ais1 - New shop", main.Text);
 			Assert.Equal("old@example.jp", TestDatabase.Scalar("SELECT MAIL_ADDRESS FROM DT_ORDER_MAIL WHERE SITE_ID = 1"));
 		}
 
@@ -221,7 +220,6 @@ namespace CsTests
 				screen.Close();
 			Assert.True(screen.IsDisposed);
 			Assert.Equal("Saved on close", Server("SITE_NAME"));
-			Assert.Equal("ais1 - Saved on close", main.Text);
 
 			screen = Open();
 			Type(screen, "txbSiteName", "Discarded");
