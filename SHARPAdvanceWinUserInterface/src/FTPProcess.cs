@@ -16,7 +16,7 @@ namespace SHARP.Advance.Win.UserInterface
     public class FTPProcess
     {
         public const int DEFAULT_RETRY_COUNT = 3;
-        private const int FTP_SERVER_PORT = 0x15;
+        private const int FTP_SERVER_PORT = 21;
         private const int FTP_TIMEOUT = 30000;
         private static readonly List<string> BINARY_EXTENSION = new List<string> { "jpg", "jpeg", "png", "gif", "bmp", "tiff", "psd", "doc", "xls", "ppt", "docx", "xlsx", "pptx", "pdf", "rdf", "mpg", "wmv", "avi", "mov", "amc", "mp3", "wav", "swf", "lzh", "zip", "rar" };
         private FtpEventHandler FtpTrace;
@@ -28,13 +28,13 @@ namespace SHARP.Advance.Win.UserInterface
         private Logging _log;
         private List<string> allowPath = new List<string>();
         private string currentDirectory = string.Empty;
-        private int retryCount = 3;
+        private int retryCount = DEFAULT_RETRY_COUNT;
         private List<string> error_delete = new List<string>();
         private List<string> error_files = new List<string>();
         private List<string> excludePath = new List<string>();
         private string ftpPassword;
         private string ftpServer;
-        private string ftpUseerId;
+        private string ftpUserId;
         private static P0902List dir_permission = new P0902List();
         private static P0902List file_permission = new P0902List();
         private long uploadSize = 0L;
@@ -128,7 +128,7 @@ namespace SHARP.Advance.Win.UserInterface
         {
             this.ftpTransfer = ftp;
             this.ftpServer = this.ftpTransfer.Server;
-            this.ftpUseerId = this.ftpTransfer.Username;
+            this.ftpUserId = this.ftpTransfer.Username;
             this.ftpPassword = this.ftpTransfer.Password;
             this.ftpTransfer.MaxTransferRate = 0;
             this.ftpTransfer.Trace += new Dart.PowerTCP.SecureFtp.SegmentEventHandler(this.Ftp_Trace);
@@ -139,11 +139,11 @@ namespace SHARP.Advance.Win.UserInterface
         public FTPProcess(string server, string username, string password, Logging logging)
         {
             this.ftpServer = server;
-            this.ftpUseerId = username;
+            this.ftpUserId = username;
             this.ftpPassword = password;
             this.ftpTransfer = new Dart.PowerTCP.SecureFtp.Ftp();
-            this.ftpTransfer.ServerPort = 0x15;
-            this.ftpTransfer.Timeout = 0x7530;
+            this.ftpTransfer.ServerPort = FTP_SERVER_PORT;
+            this.ftpTransfer.Timeout = FTP_TIMEOUT;
             this.ftpTransfer.Passive = true;
             this.ftpTransfer.DoEvents = true;
             this.ftpTransfer.FileType = Dart.PowerTCP.SecureFtp.FileType.Ascii;
@@ -154,7 +154,7 @@ namespace SHARP.Advance.Win.UserInterface
             this.ftpTransfer.ConnectedChanged += new EventHandler(this.Ftp_ConnectedChanged);
             this._log = logging;
             this.ftpTransfer.Server = this.ftpServer;
-            this.ftpTransfer.Username = this.ftpUseerId;
+            this.ftpTransfer.Username = this.ftpUserId;
             this.ftpTransfer.Password = this.ftpPassword;
             this._log.Debug("FTP Process Start");
         }
@@ -221,7 +221,7 @@ namespace SHARP.Advance.Win.UserInterface
             {
                 return string.Empty;
             }
-            string str = string.Empty;
+            string octal = string.Empty;
             // Drops the leading type character of a listing mode string such as "drwxr-xr-x",
             // leaving nine characters read as three rwx triplets. The string must hold at least
             // ten characters or Substring throws.
@@ -230,22 +230,22 @@ namespace SHARP.Advance.Win.UserInterface
             // group 4+0+1=5, others 4+0+0=4.
             for (int i = 0; i < 3; i++)
             {
-                int num2 = 0;
+                int digit = 0;
                 if (entry.Substring(i * 3, 1) == "r")
                 {
-                    num2 += 4;
+                    digit += 4;
                 }
                 if (entry.Substring((i * 3) + 1, 1) == "w")
                 {
-                    num2 += 2;
+                    digit += 2;
                 }
                 if (entry.Substring((i * 3) + 2, 1) == "x")
                 {
-                    num2++;
+                    digit++;
                 }
-                str = str + num2;
+                octal = octal + digit;
             }
-            return str;
+            return octal;
         }
 
         public static DateTime ConvertDateString(string RawData)
@@ -259,27 +259,27 @@ namespace SHARP.Advance.Win.UserInterface
             {
                 // Collapses one run of double spaces so a padded day such as "Jan  5" splits into
                 // month, day and a third field holding either a time or a year.
-                string[] strArray = RawData.Replace("  ", " ").Split(new char[] { ' ' });
+                string[] fields = RawData.Replace("  ", " ").Split(new char[] { ' ' });
                 // A third field with a colon is a time with no year, so the current year is
                 // assumed.
-                if (strArray[2].IndexOf(":") != -1)
+                if (fields[2].IndexOf(":") != -1)
                 {
-                    string str = DateTime.Now.Year.ToString();
-                    time = Convert.ToDateTime(strArray[0] + " " + strArray[1] + " " + str + " " + strArray[2]);
+                    string currentYear = DateTime.Now.Year.ToString();
+                    time = Convert.ToDateTime(fields[0] + " " + fields[1] + " " + currentYear + " " + fields[2]);
                     // A stamp that lands in the future under the current year is shifted back 365
                     // days. For example "Dec 30 10:00" read on Jan 2 becomes the previous
                     // December.
                     if (time > DateTime.Now)
                     {
-                        time = time.Subtract(new TimeSpan(0x16d, 0, 0, 0));
+                        time = time.Subtract(new TimeSpan(365, 0, 0, 0));
                     }
                     return time;
                 }
                 // A third field without a colon is a year. Noon is used as the time because the
                 // listing carries none.
-                string str2 = strArray[2];
-                strArray[2] = "12:00";
-                time = Convert.ToDateTime(strArray[0] + " " + strArray[1] + " " + str2 + " " + strArray[2]);
+                string year = fields[2];
+                fields[2] = "12:00";
+                time = Convert.ToDateTime(fields[0] + " " + fields[1] + " " + year + " " + fields[2]);
             }
             catch
             {
@@ -474,7 +474,7 @@ namespace SHARP.Advance.Win.UserInterface
             {
                 // Used as a connectivity check; a failure is reported through the connection event
                 // with the prompt to check host, user ID and password.
-                Invoke invoke = this.ftpTransfer.Invoke(FtpCommand.Noop);
+                this.ftpTransfer.Invoke(FtpCommand.Noop);
             }
             catch (Exception exception)
             {
@@ -488,8 +488,8 @@ namespace SHARP.Advance.Win.UserInterface
         public bool DoRetr(string serverFilePath, string localFilePath, P0902List.TRANSFER_MODE transfer_mode)
         {
             FtpFile file = null;
-            int num = 1;
-            bool flag = true;
+            int retry = 1;
+            bool failed = true;
             try
             {
                 // The transfer type is set on the shared connection and stays in effect for later
@@ -511,25 +511,25 @@ namespace SHARP.Advance.Win.UserInterface
                 // After the first failure up to retryCount more attempts are made, so with the
                 // default of 3 a file is tried at most four times. A retryCount of 0 or less makes
                 // no retry.
-                while (num <= this.retryCount)
+                while (retry <= this.retryCount)
                 {
                     try
                     {
                         file = this.ftpTransfer.Get(serverFilePath, localFilePath);
-                        flag = false;
+                        failed = false;
                         break;
                     }
                     catch (Exception exception2)
                     {
                         this._log.Error(exception2.Message);
-                        if (num <= this.retryCount)
+                        if (retry <= this.retryCount)
                         {
-                            this.AddLog("retry (" + num.ToString() + ") error. continue ");
+                            this.AddLog("retry (" + retry.ToString() + ") error. continue ");
                         }
                     }
-                    num++;
+                    retry++;
                 }
-                if (flag)
+                if (failed)
                 {
                     this.AddLog("download retry error. " + serverFilePath);
                     return false;
@@ -599,8 +599,8 @@ namespace SHARP.Advance.Win.UserInterface
         public bool DoStore(string localFilePath, string serverFilePath, P0902List.TRANSFER_MODE transfer_mode)
         {
             FtpFile file = null;
-            int num = 1;
-            bool flag = true;
+            int retry = 1;
+            bool failed = true;
             try
             {
                 if (transfer_mode == P0902List.TRANSFER_MODE.BINARY)
@@ -619,25 +619,25 @@ namespace SHARP.Advance.Win.UserInterface
                 this.AddLog("upload error! retry start : " + localFilePath);
                 // Same retry rule as DoRetr: one attempt plus up to retryCount retries, failure
                 // reported only after all of them.
-                while (num <= this.retryCount)
+                while (retry <= this.retryCount)
                 {
                     try
                     {
                         file = this.ftpTransfer.Put(localFilePath, serverFilePath);
-                        flag = false;
+                        failed = false;
                         break;
                     }
                     catch (Exception exception2)
                     {
                         this._log.Error(exception2.Message);
-                        if (num <= this.retryCount)
+                        if (retry <= this.retryCount)
                         {
-                            this.AddLog("retry (" + num.ToString() + ") error. continue ");
+                            this.AddLog("retry (" + retry.ToString() + ") error. continue ");
                         }
                     }
-                    num++;
+                    retry++;
                 }
-                if (flag)
+                if (failed)
                 {
                     this.AddLog("upload retry error. " + localFilePath);
                     return false;
@@ -684,8 +684,8 @@ namespace SHARP.Advance.Win.UserInterface
         public bool GetServerDirectoryFileAsc(string path, P0902List dir, P0902List file)
         {
             Listing listing = null;
-            int num = 1;
-            bool flag = true;
+            int retry = 1;
+            bool failed = true;
             if (this.cancelFlg)
             {
                 return false;
@@ -704,21 +704,21 @@ namespace SHARP.Advance.Win.UserInterface
                 catch (Exception exception)
                 {
                     this._log.Error(exception.Message);
-                    while (num <= this.retryCount)
+                    while (retry <= this.retryCount)
                     {
                         try
                         {
                             listing = this.ftpTransfer.List("", true);
-                            flag = false;
+                            failed = false;
                             break;
                         }
                         catch (Exception exception2)
                         {
                             this._log.Error(exception2.Message);
                         }
-                        num++;
+                        retry++;
                     }
-                    if (flag)
+                    if (failed)
                     {
                         throw new AdvanceException("サイトのファイル一覧取得に失敗しました。");
                     }
@@ -739,12 +739,12 @@ namespace SHARP.Advance.Win.UserInterface
                     // Links are collected with files and are not followed as folders.
                     if ((entry.Type == EntryType.File) || (entry.Type == EntryType.Link))
                     {
-                        string str = path + "/" + entry.Name;
-                        if (this.IsAllow(str) && !this.IsExclude(str, false))
+                        string fullPath = path + "/" + entry.Name;
+                        if (this.IsAllow(fullPath) && !this.IsExclude(fullPath, false))
                         {
                             P0902Data data = new P0902Data();
                             data.Name = entry.Name;
-                            data.ServerFullPath = str;
+                            data.ServerFullPath = fullPath;
                             data.Type = entry.Type;
                             data.FileSize = entry.Size;
                             data.Permission = ConvertPermissionsString(entry.Permissions);
@@ -754,26 +754,26 @@ namespace SHARP.Advance.Win.UserInterface
                         }
                     }
                 }
-                foreach (ListEntry entry2 in listing)
+                foreach (ListEntry entry in listing)
                 {
                     // The "." and ".." entries are skipped, or the walk would recurse forever.
-                    if (((entry2.Type == EntryType.Directory) && (entry2.Name != ".")) && (entry2.Name != ".."))
+                    if (((entry.Type == EntryType.Directory) && (entry.Name != ".")) && (entry.Name != ".."))
                     {
-                        string str2 = path + "/" + entry2.Name;
-                        if (this.IsAllow(str2) && !this.IsExclude(str2, false))
+                        string fullPath = path + "/" + entry.Name;
+                        if (this.IsAllow(fullPath) && !this.IsExclude(fullPath, false))
                         {
-                            P0902Data data2 = new P0902Data();
-                            data2.Name = entry2.Name;
-                            data2.ServerFullPath = str2;
-                            data2.Type = entry2.Type;
-                            data2.FileSize = entry2.Size;
-                            data2.Permission = ConvertPermissionsString(entry2.Permissions);
-                            data2.LastUpdate = ConvertDateString(entry2.TimeStamp);
-                            dir.Add(data2);
+                            P0902Data data = new P0902Data();
+                            data.Name = entry.Name;
+                            data.ServerFullPath = fullPath;
+                            data.Type = entry.Type;
+                            data.FileSize = entry.Size;
+                            data.Permission = ConvertPermissionsString(entry.Permissions);
+                            data.LastUpdate = ConvertDateString(entry.TimeStamp);
+                            dir.Add(data);
                             // The walk changes the working directory and it is not changed
                             // back, so this loop relies on having read the whole listing before
                             // recursing.
-                            this.GetServerDirectoryFileAsc(str2, dir, file);
+                            this.GetServerDirectoryFileAsc(fullPath, dir, file);
                         }
                     }
                 }
@@ -797,8 +797,8 @@ namespace SHARP.Advance.Win.UserInterface
         public bool GetServerDirectoryFileDesc(string path, P0902List dir, P0902List file)
         {
             Listing listing = null;
-            int num = 1;
-            bool flag = true;
+            int retry = 1;
+            bool failed = true;
             if (this.cancelFlg)
             {
                 return false;
@@ -816,21 +816,21 @@ namespace SHARP.Advance.Win.UserInterface
                 catch (Exception exception)
                 {
                     this._log.Error(exception.Message);
-                    while (num <= this.retryCount)
+                    while (retry <= this.retryCount)
                     {
                         try
                         {
                             listing = this.ftpTransfer.List("", true);
-                            flag = false;
+                            failed = false;
                             break;
                         }
                         catch (Exception exception2)
                         {
                             this._log.Error(exception2.Message);
                         }
-                        num++;
+                        retry++;
                     }
-                    if (flag)
+                    if (failed)
                     {
                         throw new AdvanceException("サイトのファイル一覧取得に失敗しました。");
                     }
@@ -848,15 +848,15 @@ namespace SHARP.Advance.Win.UserInterface
                 {
                     if (((entry.Type == EntryType.Directory) && (entry.Name != ".")) && (entry.Name != ".."))
                     {
-                        string str = path + "/" + entry.Name;
-                        if (this.IsAllow(str) && !this.IsExclude(str, false))
+                        string fullPath = path + "/" + entry.Name;
+                        if (this.IsAllow(fullPath) && !this.IsExclude(fullPath, false))
                         {
                             // Recursing before adding puts child directories ahead of their parent
                             // in the dir list.
-                            this.GetServerDirectoryFileDesc(str, dir, file);
+                            this.GetServerDirectoryFileDesc(fullPath, dir, file);
                             P0902Data data = new P0902Data();
                             data.Name = entry.Name;
-                            data.ServerFullPath = str;
+                            data.ServerFullPath = fullPath;
                             data.Type = entry.Type;
                             data.FileSize = entry.Size;
                             data.Permission = ConvertPermissionsString(entry.Permissions);
@@ -865,22 +865,22 @@ namespace SHARP.Advance.Win.UserInterface
                         }
                     }
                 }
-                foreach (ListEntry entry2 in listing)
+                foreach (ListEntry entry in listing)
                 {
-                    if ((entry2.Type == EntryType.File) || (entry2.Type == EntryType.Link))
+                    if ((entry.Type == EntryType.File) || (entry.Type == EntryType.Link))
                     {
-                        string str2 = path + "/" + entry2.Name;
-                        if (this.IsAllow(str2) && !this.IsExclude(str2, false))
+                        string fullPath = path + "/" + entry.Name;
+                        if (this.IsAllow(fullPath) && !this.IsExclude(fullPath, false))
                         {
-                            P0902Data data2 = new P0902Data();
-                            data2.Name = entry2.Name;
-                            data2.ServerFullPath = str2;
-                            data2.Type = entry2.Type;
-                            data2.FileSize = entry2.Size;
-                            data2.Permission = ConvertPermissionsString(entry2.Permissions);
-                            data2.LastUpdate = ConvertDateString(entry2.TimeStamp);
-                            data2.TransferMode = GetTransferMode(System.IO.Path.GetExtension(entry2.Name));
-                            file.Add(data2);
+                            P0902Data data = new P0902Data();
+                            data.Name = entry.Name;
+                            data.ServerFullPath = fullPath;
+                            data.Type = entry.Type;
+                            data.FileSize = entry.Size;
+                            data.Permission = ConvertPermissionsString(entry.Permissions);
+                            data.LastUpdate = ConvertDateString(entry.TimeStamp);
+                            data.TransferMode = GetTransferMode(System.IO.Path.GetExtension(entry.Name));
+                            file.Add(data);
                         }
                     }
                 }
@@ -917,30 +917,30 @@ namespace SHARP.Advance.Win.UserInterface
         {
             if (Directory.Exists(path))
             {
-                foreach (string str in Directory.GetFiles(path))
+                foreach (string filePath in Directory.GetFiles(path))
                 {
-                    UserInterface.P0902Data item = new UserInterface.P0902Data();
-                    FileInfo info = new FileInfo(str);
-                    item.LocalFullPath = info.FullName;
-                    item.Name = info.Name;
-                    item.Type = EntryType.File;
-                    item.LastUpdate = info.LastWriteTime;
-                    item.FileSize = info.Length;
-                    item.TransferMode = GetTransferMode(info.Extension);
-                    localFileSize += item.FileSize;
-                    file.Add(item);
+                    P0902Data data = new P0902Data();
+                    FileInfo info = new FileInfo(filePath);
+                    data.LocalFullPath = info.FullName;
+                    data.Name = info.Name;
+                    data.Type = EntryType.File;
+                    data.LastUpdate = info.LastWriteTime;
+                    data.FileSize = info.Length;
+                    data.TransferMode = GetTransferMode(info.Extension);
+                    localFileSize += data.FileSize;
+                    file.Add(data);
                 }
-                foreach (string str2 in Directory.GetDirectories(path))
+                foreach (string dirPath in Directory.GetDirectories(path))
                 {
-                    UserInterface.P0902Data data2 = new UserInterface.P0902Data();
-                    DirectoryInfo info2 = new DirectoryInfo(str2);
-                    data2.LocalFullPath = info2.FullName;
-                    data2.Name = info2.Name;
-                    data2.Type = EntryType.Directory;
-                    data2.LastUpdate = info2.LastWriteTime;
-                    data2.FileSize = 0L;
-                    dir.Add(data2);
-                    GetLocalDirectoryFile(str2, ref localFileSize, dir, file);
+                    P0902Data data = new P0902Data();
+                    DirectoryInfo info = new DirectoryInfo(dirPath);
+                    data.LocalFullPath = info.FullName;
+                    data.Name = info.Name;
+                    data.Type = EntryType.Directory;
+                    data.LastUpdate = info.LastWriteTime;
+                    data.FileSize = 0L;
+                    dir.Add(data);
+                    GetLocalDirectoryFile(dirPath, ref localFileSize, dir, file);
                 }
             }
         }
@@ -954,25 +954,25 @@ namespace SHARP.Advance.Win.UserInterface
         {
             if (Directory.Exists(path))
             {
-                foreach (string str in Directory.GetDirectories(path))
+                foreach (string dirPath in Directory.GetDirectories(path))
                 {
-                    bool flag = false;
+                    bool excluded = false;
                     if (excludeDir != null)
                     {
-                        foreach (string str2 in excludeDir)
+                        foreach (string pattern in excludeDir)
                         {
-                            if (Regex.IsMatch(str, str2))
+                            if (Regex.IsMatch(dirPath, pattern))
                             {
-                                flag = true;
+                                excluded = true;
                                 break;
                             }
                         }
                     }
-                    if (!flag)
+                    if (!excluded)
                     {
-                        GetLocalDirectoryFileDesc(str, ref localFileSize, dir, file, excludeDir);
-                        UserInterface.P0902Data data = new UserInterface.P0902Data();
-                        DirectoryInfo info = new DirectoryInfo(str);
+                        GetLocalDirectoryFileDesc(dirPath, ref localFileSize, dir, file, excludeDir);
+                        P0902Data data = new P0902Data();
+                        DirectoryInfo info = new DirectoryInfo(dirPath);
                         data.LocalFullPath = info.FullName;
                         data.Name = info.Name;
                         data.Type = EntryType.Directory;
@@ -981,18 +981,18 @@ namespace SHARP.Advance.Win.UserInterface
                         dir.Add(data);
                     }
                 }
-                foreach (string str3 in Directory.GetFiles(path))
+                foreach (string filePath in Directory.GetFiles(path))
                 {
-                    UserInterface.P0902Data data2 = new UserInterface.P0902Data();
-                    FileInfo info2 = new FileInfo(str3);
-                    data2.LocalFullPath = info2.FullName;
-                    data2.Name = info2.Name;
-                    data2.Type = EntryType.File;
-                    data2.LastUpdate = info2.LastWriteTime;
-                    data2.FileSize = info2.Length;
-                    data2.TransferMode = GetTransferMode(info2.Extension);
-                    localFileSize += data2.FileSize;
-                    file.Add(data2);
+                    P0902Data data = new P0902Data();
+                    FileInfo info = new FileInfo(filePath);
+                    data.LocalFullPath = info.FullName;
+                    data.Name = info.Name;
+                    data.Type = EntryType.File;
+                    data.LastUpdate = info.LastWriteTime;
+                    data.FileSize = info.Length;
+                    data.TransferMode = GetTransferMode(info.Extension);
+                    localFileSize += data.FileSize;
+                    file.Add(data);
                 }
             }
         }
@@ -1030,9 +1030,9 @@ namespace SHARP.Advance.Win.UserInterface
             {
                 return true;
             }
-            foreach (string str in this.allowPath)
+            foreach (string pattern in this.allowPath)
             {
-                if (Regex.IsMatch(value, str))
+                if (Regex.IsMatch(value, pattern))
                 {
                     return true;
                 }
@@ -1040,7 +1040,7 @@ namespace SHARP.Advance.Win.UserInterface
             return false;
         }
 
-        private bool IsExclude(string value, bool pattern_macht)
+        private bool IsExclude(string value, bool prefixMatch)
         {
             if (string.IsNullOrEmpty(value))
             {
@@ -1053,11 +1053,11 @@ namespace SHARP.Advance.Win.UserInterface
             // In prefix mode a path counts as excluded when it starts with an entry, so a folder
             // entry also covers its contents. value must be at least as long as each entry tested,
             // or Substring throws.
-            if (pattern_macht)
+            if (prefixMatch)
             {
-                foreach (string str in this.excludePath)
+                foreach (string entry in this.excludePath)
                 {
-                    if (str == value.Substring(0, str.Length))
+                    if (entry == value.Substring(0, entry.Length))
                     {
                         return true;
                     }
