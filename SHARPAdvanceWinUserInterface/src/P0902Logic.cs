@@ -145,22 +145,22 @@ namespace SHARP.Advance.Win.UserInterface
                 {
                     // A false result, meaning other than one row affected, is ignored and does not
                     // stop or roll back the transaction.
-                    bool result = dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
+                    dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
                     site_file_id++;
                 }
                 foreach (P0902Data data in upload_html_file)
                 {
-                    bool result = dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
+                    dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
                     site_file_id++;
                 }
                 foreach (P0902Data data in upload_ssl_dir)
                 {
-                    bool result = dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
+                    dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
                     site_file_id++;
                 }
                 foreach (P0902Data data in upload_ssl_file)
                 {
-                    bool result = dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
+                    dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
                     site_file_id++;
                 }
                 dac_util.Commit();
@@ -197,12 +197,12 @@ namespace SHARP.Advance.Win.UserInterface
                 // 1–2 and 3–5.
                 foreach (P0902Data data in upload_dir)
                 {
-                    bool result = dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
+                    dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
                     site_file_id++;
                 }
                 foreach (P0902Data data in upload_file)
                 {
-                    bool result = dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
+                    dac.InsertSiteFileInfo(dac_util, site_id, site_kbn, site_file_id, data);
                     site_file_id++;
                 }
                 dac_util.Commit();
