@@ -23,8 +23,8 @@ Public Class Form_Launcher
     ''' <summary>
     ''' Both arrays hold ten entries, indexes 0 to 9, matching the ten tag and icon slots.
     ''' </summary>
-    Dim Tags(9) As kTags                                '表示するタグ位置・大きさ　インスタンス作成
-    Dim Icons(9) As kTags                               'アイコン位置・大きさ　インスタンス作成
+    Dim Tags(kousei_maxtagsu) As kTags                                '表示するタグ位置・大きさ　インスタンス作成
+    Dim Icons(kousei_maxiconsu) As kTags                               'アイコン位置・大きさ　インスタンス作成
     Dim IconHyojiRyouiki As kTags                       'アイコン表示領域定義
     Dim TagHyojiRyouiki As kTags                        'タグ表示領域定義 
     Dim IconHyojiRyouikiSW As Boolean = (False)         'アイコン表示領域表示・非表示判定用
@@ -113,7 +113,7 @@ Public Class Form_Launcher
         If Not kousei_kidou_mode = "normal" Then
             ' Yukou_IconSu above 9 means all ten slots are used. The count is refreshed only by
             ' GamenHyoji while the icon area is shown, which it always is in setting mode.
-            If Yukou_IconSu > 9 Then                                                    'アイコン１０個登録されていたら入力無効
+            If Yukou_IconSu > kousei_maxiconsu Then                                                    'アイコン１０個登録されていたら入力無効
                 e.Effect = DragDropEffects.None
             Else
                 If e.Data.GetDataPresent(DataFormats.FileDrop) Then
@@ -135,7 +135,7 @@ Public Class Form_Launcher
                         DataFormats.FileDrop, False), String())                 'アイコン１つ目のみ有効
             ' The loop runs at most once because of Exit For. It appends at index Yukou_IconSu,
             ' and when that is already 10 it does not run at all.
-            For i = Yukou_IconSu To 9                                               'アイコン１０個登録されてはいない
+            For i = Yukou_IconSu To kousei_maxiconsu                                               'アイコン１０個登録されてはいない
 
                 IconsIndex = i
                 ' The count is raised at once, so the next drop goes to the following slot even
@@ -555,7 +555,7 @@ SYORI:
         Dim i As Integer
 
         Yukou_TagSu = (0)
-        For i = (0) To (9)
+        For i = 0 To kousei_maxtagsu
             ' This counts non-empty titles across all ten slots, but the count is then used as the
             ' number of leading tags (loops run 0 to Yukou_TagSu - 1). Insert and delete keep
             ' titles packed from index 0 by shifting. In VB an empty string equals Nothing, so a
@@ -571,14 +571,14 @@ SYORI:
         ' Any other edge value leaves the previous sizes in place.
         Select Case kousei_hyouji_ichi
             Case "T", "B"                                                           '上下表示
-                For i = (0) To (9)
+                For i = 0 To kousei_maxtagsu
                     Tags(i).Width = kousei_yokotag_width
                     Tags(i).Height = kousei_yokotag_height
                 Next
                 tag_width = kousei_yokotag_width
                 tag_height = kousei_yokotag_height
             Case "L", "R"                                                           '左右表示
-                For i = (0) To (9)
+                For i = 0 To kousei_maxtagsu
                     Tags(i).Width = kousei_tatetag_width
                     Tags(i).Height = kousei_tatetag_height
                 Next
@@ -717,9 +717,9 @@ SYORI:
         Dim savFontColor, savFontName As String
         Dim savFontSize As Single
         Dim savFontStyle As FontStyle
-        Dim savIconImage(9) As System.Drawing.Icon
+        Dim savIconImage(kousei_maxiconsu) As System.Drawing.Icon
         Dim savImage As String
-        Dim savProgramIcon(9), savProgramId(9), savProgramName(9) As String
+        Dim savProgramIcon(kousei_maxiconsu), savProgramId(kousei_maxiconsu), savProgramName(kousei_maxiconsu) As String
         Dim savTitle As String
         Dim TagCenterX As Double = Tags(TagsIndex).X + Tags(TagsIndex).Width / 2        '移動タグの中心x座標
         Dim HaniEndX, HaniStartX As Double
@@ -785,7 +785,7 @@ SYORI:
             savTitle = kousei_tag_title(TagsIndex)
             ' All ten icon slots of the dragged tag are saved with it, so its icons travel with
             ' the tag to the new index.
-            For i = (0) To (9)
+            For i = 0 To kousei_maxiconsu
                 savProgramName(i) = kousei_tag_programname(TagsIndex, i)
                 savProgramId(i) = kousei_tag_programid(TagsIndex, i)
                 savProgramIcon(i) = kousei_tag_programicon(TagsIndex, i)
@@ -805,7 +805,7 @@ SYORI:
                 kousei_tag_fontstyle(Idousaki - 1) = savFontStyle
                 kousei_tag_fontcolor(Idousaki - 1) = savFontColor
                 kousei_tag_title(Idousaki - 1) = savTitle
-                For i = (0) To (9)
+                For i = 0 To kousei_maxiconsu
                     kousei_tag_programname(Idousaki - 1, i) = savProgramName(i)
                     kousei_tag_programid(Idousaki - 1, i) = savProgramId(i)
                     kousei_tag_programicon(Idousaki - 1, i) = savProgramIcon(i)
@@ -823,7 +823,7 @@ SYORI:
                 kousei_tag_fontstyle(Idousaki) = savFontStyle
                 kousei_tag_fontcolor(Idousaki) = savFontColor
                 kousei_tag_title(Idousaki) = savTitle
-                For i = (0) To (9)
+                For i = 0 To kousei_maxiconsu
                     kousei_tag_programname(Idousaki, i) = savProgramName(i)
                     kousei_tag_programid(Idousaki, i) = savProgramId(i)
                     kousei_tag_programicon(Idousaki, i) = savProgramIcon(i)
@@ -841,7 +841,7 @@ SYORI:
         'アイコンの大きさ設定
         Dim i As Integer
 
-        For i = (0) To (9)
+        For i = 0 To kousei_maxiconsu
             Icon_size_set(i)
         Next
     End Sub
@@ -1171,7 +1171,7 @@ SYORI:
         If IconHyojiRyouikiSW Or kousei_kidou_mode = "setting" Then                 'アイコン表示
             yukou_iconno = (0)
             'アイコン個数取得
-            For i = (0) To (9)
+            For i = 0 To kousei_maxiconsu
                 ' Registered icons are counted across all ten slots. This is also the only place
                 ' Yukou_IconSu is refreshed, so the count is current only after a redraw with the
                 ' icon area shown.
@@ -1409,12 +1409,12 @@ SYORI:
         End If
         ' Right insert is unavailable on the last slot or when all ten tags exist. Left insert is
         ' only blocked by ten tags.
-        If TagsIndex = (9) Or kousei_tag_title(9) <> Nothing Then                   'タグ追加メニュー選択可能、不可能チェック
+        If TagsIndex = kousei_maxtagsu Or kousei_tag_title(kousei_maxtagsu) <> Nothing Then                   'タグ追加メニュー選択可能、不可能チェック
             MenuItemTagRightInsert.Enabled = (False)
         Else
             MenuItemTagRightInsert.Enabled = (True)
         End If
-        If kousei_tag_title(9) <> Nothing Then
+        If kousei_tag_title(kousei_maxtagsu) <> Nothing Then
             MenuItemTagLeftInsert.Enabled = (False)
         Else
             MenuItemTagLeftInsert.Enabled = (True)
@@ -1446,7 +1446,7 @@ SYORI:
         Dim i As Integer
         ' The shift starts from slot 9, so whatever was in slot 9 is overwritten. The Popup
         ' handler disables insertion once slot 9 holds a title.
-        For i = (9) To TagsIndex + 1 Step -1                                        '挿入個所以降データ後退
+        For i = kousei_maxtagsu To TagsIndex + 1 Step -1                                        '挿入個所以降データ後退
             TagNaiyouIdou(i, (i - 1))
         Next
         TagNaiyouDelete(TagsIndex + 1)                                              '挿入個所を削除
@@ -1469,7 +1469,7 @@ SYORI:
     Private Sub MenuItemTagLeftInsert_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItemTagLeftInsert.Click
         'タグの追加（左側に追加）
         Dim i As Integer
-        For i = (9) To TagsIndex + 1 Step -1                                        '挿入個所以降データ後退
+        For i = kousei_maxtagsu To TagsIndex + 1 Step -1                                        '挿入個所以降データ後退
             TagNaiyouIdou(i, (i - 1))
         Next
         ' The left insert keeps TagsIndex, so the new tag takes the selected slot and the old
@@ -1503,7 +1503,7 @@ SYORI:
             For i = TagsIndex To (8)                                                    '選択されているタグの位置～最後のタグまでデータの前進
                 TagNaiyouIdou(i, (i + 1))
             Next
-            TagNaiyouDelete(9)                                                          '最後のタグを削除
+            TagNaiyouDelete(kousei_maxtagsu)                                                          '最後のタグを削除
             Yukou_TagSu = Yukou_TagSu - 1
             ' After a delete the selection always returns to the first tag.
             TagsIndex = (0)                                                             '選択されているタグを1番目にして表示更新
@@ -1567,7 +1567,7 @@ SYORI:
             For i = IconsIndex To (8)                                                   '選択されているアイコンの位置～最後のアイコンまでデータの前進
                 IconNaiyouIdou(i, (i + 1))
             Next
-            IconNaiyouDelete((9))                                                       '最後のアイコンを削除
+            IconNaiyouDelete(kousei_maxiconsu)                                                       '最後のアイコンを削除
             GamenHyoji(TagsIndex)
             ' After GamenHyoji recounts, an enlarged index equal to the count points past the last
             ' icon, so the hover state is dropped.

@@ -95,7 +95,7 @@ Public Class Form_Tag_Settings
         Dim L As Integer
         ' Ten tag slots. Placeholder titles may repeat, and the edited tag is skipped so it can
         ' keep its own title.
-        For L = 0 To 9
+        For L = 0 To kousei_maxtagsu
             If kousei_tag_title(L) <> "新しいタグ" Then
                 If Not L = TagsIndex Then
                     If Me.TxtTitle.Text = kousei_tag_title(L) Then

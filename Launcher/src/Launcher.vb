@@ -295,7 +295,7 @@ Module Launcher
                 '   １つづつシフトする
                 Call TagNaiyouIdou(i, i + 1)
             Next
-            Call TagNaiyouDelete(9)                             '   最後の収録項目をクリア
+            Call TagNaiyouDelete(kousei_maxtagsu)                             '   最後の収録項目をクリア
             ' The ACCESSMAKER tag, removed next, moves down with the later tags.
             If accessmakerTagIx > wkIx Then accessmakerTagIx -= 1
             ' populate変数の内容を名称に反映
@@ -321,7 +321,7 @@ Module Launcher
                 '   １つづつシフトする
                 Call TagNaiyouIdou(i, i + 1)
             Next
-            Call TagNaiyouDelete(9)                             '   最後の収録項目をクリア
+            Call TagNaiyouDelete(kousei_maxtagsu)                             '   最後の収録項目をクリア
             ' populate変数の内容を名称に反映
             Call hensu_to_doc()
 
@@ -385,7 +385,7 @@ Module Launcher
                     '   １つづつシフトする
                     Call TagNaiyouIdou(i, i + 1)
                 Next
-                Call TagNaiyouDelete(9)                             '   最後の収録項目をクリア
+                Call TagNaiyouDelete(kousei_maxtagsu)                             '   最後の収録項目をクリア
 
                 Call hensu_to_doc()
 
@@ -538,10 +538,10 @@ Module Launcher
     Public Sub IconImageSet()
         Dim wkInx As Integer
         Dim wkInx2 As Integer
-        For wkInx = 0 To 9
+        For wkInx = 0 To kousei_maxtagsu
             ' もし kousei_tag_title(wkInx) がnothingでない　時しかやらない；
             If kousei_tag_title(wkInx) <> Nothing Then
-                For wkInx2 = 0 To 9
+                For wkInx2 = 0 To kousei_maxiconsu
                     If kousei_tag_programid(wkInx, wkInx2) <> Nothing Then
                         IconImage(wkInx, wkInx2) = IconSyutoku(kousei_tag_programid(wkInx, wkInx2), kousei_tag_programicon(wkInx, wkInx2))
                     End If

@@ -14,11 +14,7 @@ Module module_kousei
     ''' </summary>
     Public TagsIndex As Integer = 0
     Public IconsIndex As Integer = 0
-    ''' <summary>
-    ''' The bounds must match kousei_maxtagsu and kousei_maxiconsu, since TagNaiyouIdou and
-    ''' TagNaiyouDelete index this array alongside the kousei_tag_program arrays with the same loop.
-    ''' </summary>
-    Public IconImage(9, 9) As Icon
+    Public IconImage(kousei_maxtagsu, kousei_maxiconsu) As Icon
     ''' <summary>
     ''' Copies every add element of configuration/appSettings into the module variables. doc must
     ''' already be loaded. A key absent from the file leaves its variable at the value it held
@@ -245,8 +241,7 @@ Module module_kousei
         kousei_tag_fontcolor(Idousaki) = kousei_tag_fontcolor(Idoumoto)
         kousei_tag_title(Idousaki) = kousei_tag_title(Idoumoto)
         Dim icon_index As Integer
-        ' 0 To 9 must stay equal to kousei_maxiconsu and to the second bound of IconImage.
-        For icon_index = 0 To 9
+        For icon_index = 0 To kousei_maxiconsu
             kousei_tag_programname(Idousaki, icon_index) = kousei_tag_programname(Idoumoto, icon_index)
             kousei_tag_programid(Idousaki, icon_index) = kousei_tag_programid(Idoumoto, icon_index)
             kousei_tag_programicon(Idousaki, icon_index) = kousei_tag_programicon(Idoumoto, icon_index)
@@ -263,7 +258,7 @@ Module module_kousei
         Dim icon_index As Integer
         kousei_tag_title(hDelIndex) = Nothing
         kousei_tag_image(hDelIndex) = Nothing
-        For icon_index = 0 To 9
+        For icon_index = 0 To kousei_maxiconsu
             kousei_tag_programname(hDelIndex, icon_index) = Nothing
             kousei_tag_programid(hDelIndex, icon_index) = Nothing
             ' Set to "0", not Nothing, matching the value the template gives an empty icon slot.
