@@ -555,7 +555,7 @@ SYORI:
         Dim i As Integer
 
         Yukou_TagSu = (0)
-        For i = 0 To kousei_maxtagsu
+        For i = (0) To kousei_maxtagsu
             ' This counts non-empty titles across all ten slots, but the count is then used as the
             ' number of leading tags (loops run 0 to Yukou_TagSu - 1). Insert and delete keep
             ' titles packed from index 0 by shifting. In VB an empty string equals Nothing, so a
@@ -571,14 +571,14 @@ SYORI:
         ' Any other edge value leaves the previous sizes in place.
         Select Case kousei_hyouji_ichi
             Case "T", "B"                                                           '上下表示
-                For i = 0 To kousei_maxtagsu
+                For i = (0) To kousei_maxtagsu
                     Tags(i).Width = kousei_yokotag_width
                     Tags(i).Height = kousei_yokotag_height
                 Next
                 tag_width = kousei_yokotag_width
                 tag_height = kousei_yokotag_height
             Case "L", "R"                                                           '左右表示
-                For i = 0 To kousei_maxtagsu
+                For i = (0) To kousei_maxtagsu
                     Tags(i).Width = kousei_tatetag_width
                     Tags(i).Height = kousei_tatetag_height
                 Next
@@ -785,7 +785,7 @@ SYORI:
             savTitle = kousei_tag_title(TagsIndex)
             ' All ten icon slots of the dragged tag are saved with it, so its icons travel with
             ' the tag to the new index.
-            For i = 0 To kousei_maxiconsu
+            For i = (0) To kousei_maxiconsu
                 savProgramName(i) = kousei_tag_programname(TagsIndex, i)
                 savProgramId(i) = kousei_tag_programid(TagsIndex, i)
                 savProgramIcon(i) = kousei_tag_programicon(TagsIndex, i)
@@ -805,7 +805,7 @@ SYORI:
                 kousei_tag_fontstyle(Idousaki - 1) = savFontStyle
                 kousei_tag_fontcolor(Idousaki - 1) = savFontColor
                 kousei_tag_title(Idousaki - 1) = savTitle
-                For i = 0 To kousei_maxiconsu
+                For i = (0) To kousei_maxiconsu
                     kousei_tag_programname(Idousaki - 1, i) = savProgramName(i)
                     kousei_tag_programid(Idousaki - 1, i) = savProgramId(i)
                     kousei_tag_programicon(Idousaki - 1, i) = savProgramIcon(i)
@@ -823,7 +823,7 @@ SYORI:
                 kousei_tag_fontstyle(Idousaki) = savFontStyle
                 kousei_tag_fontcolor(Idousaki) = savFontColor
                 kousei_tag_title(Idousaki) = savTitle
-                For i = 0 To kousei_maxiconsu
+                For i = (0) To kousei_maxiconsu
                     kousei_tag_programname(Idousaki, i) = savProgramName(i)
                     kousei_tag_programid(Idousaki, i) = savProgramId(i)
                     kousei_tag_programicon(Idousaki, i) = savProgramIcon(i)
@@ -841,7 +841,7 @@ SYORI:
         'アイコンの大きさ設定
         Dim i As Integer
 
-        For i = 0 To kousei_maxiconsu
+        For i = (0) To kousei_maxiconsu
             Icon_size_set(i)
         Next
     End Sub
@@ -1171,7 +1171,7 @@ SYORI:
         If IconHyojiRyouikiSW Or kousei_kidou_mode = "setting" Then                 'アイコン表示
             yukou_iconno = (0)
             'アイコン個数取得
-            For i = 0 To kousei_maxiconsu
+            For i = (0) To kousei_maxiconsu
                 ' Registered icons are counted across all ten slots. This is also the only place
                 ' Yukou_IconSu is refreshed, so the count is current only after a redraw with the
                 ' icon area shown.
